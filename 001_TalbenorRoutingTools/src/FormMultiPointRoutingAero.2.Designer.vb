@@ -1,0 +1,54 @@
+Partial Class FormMultiPointRoutingAero
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents FinishPage1 As AeroWizard.WizardPage
+    Friend WithEvents GroupBoxProgress As System.Windows.Forms.GroupBox
+    Friend WithEvents ButtonCancel As System.Windows.Forms.Button
+    Friend WithEvents ProgressBar1 As System.Windows.Forms.ProgressBar
+    Friend WithEvents LabelProgress As System.Windows.Forms.Label
+    Friend WithEvents chkCreateOverlay As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
+    Friend WithEvents cmdBrowseFolder As System.Windows.Forms.Button
+    Friend WithEvents txtOutputFolder As System.Windows.Forms.TextBox
+    Friend WithEvents chkMultipleFiles As System.Windows.Forms.CheckBox
+    Friend WithEvents chkOneFile As System.Windows.Forms.CheckBox
+    Friend WithEvents cmdBrowse As System.Windows.Forms.Button
+    Friend WithEvents txtOutputFile As System.Windows.Forms.TextBox
+    Friend WithEvents chkClosestN As System.Windows.Forms.CheckBox
+    Friend WithEvents txtLimit As System.Windows.Forms.TextBox
+    Friend WithEvents chkLimit As System.Windows.Forms.CheckBox
+    Friend WithEvents txtClosestN As System.Windows.Forms.TextBox
+    Friend WithEvents WizardPageChooseCalculation As AeroWizard.WizardPage
+    Friend WithEvents RadioButtonMeasureRoute As RadioButton
+    Friend WithEvents RadioButtonMultiRoute As RadioButton
+    Friend WithEvents WizardPageMeasSelectOverlays As AeroWizard.WizardPage
+    Friend WithEvents Label3 As Label
+    Friend WithEvents cbTo As ComboBox
+    Friend WithEvents Label1 As Label
+    Friend WithEvents cbFrom As ComboBox
+    Friend WithEvents GroupBox1 As GroupBox
+    Friend WithEvents lblNoGoArea As Label
+    Friend WithEvents WizardPageMeasSelectAttributes As AeroWizard.WizardPage
+    Friend WithEvents grpFrom As System.Windows.Forms.GroupBox
+    Friend WithEvents grpFromLocation As System.Windows.Forms.GroupBox
+    Friend WithEvents Label4 As Label
+    Friend WithEvents Label2 As Label
+    Friend WithEvents cbFromX As ComboBox
+    Friend WithEvents cbFromY As ComboBox
+    Friend WithEvents rbFromAttributes As RadioButton
+    Friend WithEvents rbFromItem As RadioButton
+    Friend WithEvents Label8 As Label
+    Friend WithEvents cbFromAtt As ComboBox
+    Friend WithEvents grpTo As System.Windows.Forms.GroupBox
+    Friend WithEvents grpToLocation As System.Windows.Forms.GroupBox
+    Friend WithEvents Label5 As Label
+    Friend WithEvents cbToY As ComboBox
+    Friend WithEvents Label6 As Label
+    Friend WithEvents cbToX As ComboBox
+    Friend WithEvents rbToAttributes As RadioButton
+    Friend WithEvents rbToItem As RadioButton
+    Friend WithEvents Label7 As Label
+    Friend WithEvents cbToAtt As ComboBox
+    Friend WithEvents WizardPageMeasSelectPoints As AeroWizard.WizardPage
+    Friend WithEvents GroupBox3 As GroupBox
+End Class

@@ -1,0 +1,54 @@
+Partial Class FormMultiPointRoutingAero
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents lblSnap2 As System.Windows.Forms.Label
+    Friend WithEvents txtSnapRadiusToPoints As System.Windows.Forms.TextBox
+    Friend WithEvents cmdToRemoveAll As System.Windows.Forms.Button
+    Friend WithEvents cmdToRemoveSelected As System.Windows.Forms.Button
+    Friend WithEvents cmdToAddSelected As System.Windows.Forms.Button
+    Friend WithEvents cmdToAddAll As System.Windows.Forms.Button
+    Friend WithEvents lbToSelection As System.Windows.Forms.ListBox
+    Friend WithEvents lbToAll As System.Windows.Forms.ListBox
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents cmdFromRemoveAll As System.Windows.Forms.Button
+    Friend WithEvents cmdFromRemoveSelected As System.Windows.Forms.Button
+    Friend WithEvents lblSnap1 As System.Windows.Forms.Label
+    Friend WithEvents cmdFromAddSelected As System.Windows.Forms.Button
+    Friend WithEvents txtSnapRadiusFromPoints As System.Windows.Forms.TextBox
+    Friend WithEvents cmdFromAddAll As System.Windows.Forms.Button
+    Friend WithEvents lbFromSelection As System.Windows.Forms.ListBox
+    Friend WithEvents lbFromAll As System.Windows.Forms.ListBox
+    Friend WithEvents WizardPageMultiMeasureOption As AeroWizard.WizardPage
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents TextBoxMultiSearchLimit As System.Windows.Forms.TextBox
+    Friend WithEvents TextBoxMultiSnapRadius As System.Windows.Forms.TextBox
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents LabelNoGoArea As System.Windows.Forms.Label
+    Friend WithEvents WizardPageMultiSelectFromOverlay As AeroWizard.WizardPage
+    Friend WithEvents GroupBox7 As System.Windows.Forms.GroupBox
+    Friend WithEvents RadioButtonMultiFromViewExtent As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButtonMultiFromList As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButtonMultiFromAll As System.Windows.Forms.RadioButton
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents ComboBoxFromAttribute As System.Windows.Forms.ComboBox
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents ComboBoxFromOverlay As System.Windows.Forms.ComboBox
+    Friend WithEvents WizardPageMultiSelectFromPoints As AeroWizard.WizardPage
+    Friend WithEvents LabelMultiFromRemove As System.Windows.Forms.Label
+    Friend WithEvents LabelMultiFromAdd As System.Windows.Forms.Label
+    Friend WithEvents ButtonFromRemoveAll As System.Windows.Forms.Button
+    Friend WithEvents ButtonFromRemoveSelected As System.Windows.Forms.Button
+    Friend WithEvents ButtonFromAddSelected As System.Windows.Forms.Button
+    Friend WithEvents ButtonFromAddAll As System.Windows.Forms.Button
+    Friend WithEvents ListBoxFromSelected As System.Windows.Forms.ListBox
+    Friend WithEvents ListBoxFromAll As System.Windows.Forms.ListBox
+    Friend WithEvents WizardPageMultiSelectToOverlay As AeroWizard.WizardPage
+    Friend WithEvents GroupBox9 As System.Windows.Forms.GroupBox
+    Friend WithEvents TextBoxMultiToRadius As System.Windows.Forms.TextBox
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents RadioButtonMultiToRadius As System.Windows.Forms.RadioButton
+End Class

@@ -1,0 +1,54 @@
+Partial Class frmSettings
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents txtPedestrianCrossing As System.Windows.Forms.TextBox
+    Friend WithEvents Label47 As System.Windows.Forms.Label
+    Friend WithEvents txtPedestrian As System.Windows.Forms.TextBox
+    Friend WithEvents Label48 As System.Windows.Forms.Label
+    Friend WithEvents txtCyclePath As System.Windows.Forms.TextBox
+    Friend WithEvents Label49 As System.Windows.Forms.Label
+    Friend WithEvents txtBridleway As System.Windows.Forms.TextBox
+    Friend WithEvents Label50 As System.Windows.Forms.Label
+    Friend WithEvents txtFootbridge As System.Windows.Forms.TextBox
+    Friend WithEvents CheckBoxCanalPath As System.Windows.Forms.CheckBox
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents txtCanalPath As System.Windows.Forms.TextBox
+    Friend WithEvents dtColType As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents dtColSpeed As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents PanelOsHighways As System.Windows.Forms.Panel
+    Friend WithEvents Label54 As System.Windows.Forms.Label
+    Friend WithEvents CheckBoxOpenRoads8 As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBoxOpenRoads7 As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBoxOpenRoads6 As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBoxOpenRoads5 As System.Windows.Forms.CheckBox
+    Friend WithEvents TextBoxOpenRoads7 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBoxOpenRoads5 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBoxOpenRoads8 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBoxOpenRoads6 As System.Windows.Forms.TextBox
+    Friend WithEvents ComboBoxOpenRoadsScheme As System.Windows.Forms.ComboBox
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents Panel7 As System.Windows.Forms.Panel
+    Friend WithEvents Panel8 As System.Windows.Forms.Panel
+    Friend WithEvents Panel9 As System.Windows.Forms.Panel
+    Friend WithEvents Panel10 As System.Windows.Forms.Panel
+    Friend WithEvents Panel11 As System.Windows.Forms.Panel
+    Friend WithEvents Panel12 As System.Windows.Forms.Panel
+    Friend WithEvents GroupBoxStyles As System.Windows.Forms.GroupBox
+    Friend WithEvents ButtonStyleRouteLine As System.Windows.Forms.Button
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents GroupBoxHighwaysSpeeds As System.Windows.Forms.GroupBox
+    Friend WithEvents Label35 As System.Windows.Forms.Label
+    Friend WithEvents CheckBoxHighways8 As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBoxHighways7 As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBoxHighways6 As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBoxHighways5 As System.Windows.Forms.CheckBox
+    Friend WithEvents TextBoxHighways7 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBoxHighways5 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBoxHighways8 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBoxHighways6 As System.Windows.Forms.TextBox
+    Friend WithEvents ComboBoxHighwaysScheme As System.Windows.Forms.ComboBox
+    Friend WithEvents Label36 As System.Windows.Forms.Label
+    Friend WithEvents CheckBoxHighways4 As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBoxHighways3 As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBoxHighways2 As System.Windows.Forms.CheckBox
+End Class
