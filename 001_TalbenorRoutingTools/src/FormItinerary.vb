@@ -1296,7 +1296,7 @@ Public Class FormItinerary
                 form.TopMost = True
                 form.StartPosition = FormStartPosition.CenterParent
                 Dim res As DialogResult = form.ShowDialog
-                If res = Windows.Forms.DialogResult.OK Then
+                If res = System.Windows.Forms.DialogResult.OK Then
                     'now locations are selected so add them to the itinerary
                     For Each row As LocationPoint In allLocations
                         addNewPoint(mm, row.locationX, row.locationY, "", row.locationName)

@@ -211,7 +211,7 @@ Partial Public Class FormMultiPointRoutingAero
                             sb.Append(originName)
                             sb.Append(" has failed.")
                             sb.Append(vbCrLf)
-                            If linkStatus = AutoLinkStatus.NoLinks Then
+                            If linkStatus = AutoLinkStatus.NoneFound Then
                                 sb.Append(String.Format("No links were found within the snap radius. (The point is {0:0}m from the network)", distance))
                             End If
                             If linkStatus = AutoLinkStatus.NotAutomatic Then

@@ -46,10 +46,10 @@ Partial Public Class FormMultiPointRoutingAero
     Friend WithEvents ListBoxToAll As System.Windows.Forms.ListBox
     Friend WithEvents Wizard1 As AeroWizard.WizardControl
     Friend WithEvents SaveFileDialog1 As System.Windows.Forms.SaveFileDialog
-    Friend WithEvents Label10 As Windows.Forms.Label
-    Friend WithEvents Label9 As Windows.Forms.Label
-    Friend WithEvents ComboBoxMeasurementOption As Windows.Forms.ComboBox
-    Friend WithEvents ComboBoxMultiRouteMeasurementOption As Windows.Forms.ComboBox
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents ComboBoxMeasurementOption As System.Windows.Forms.ComboBox
+    Friend WithEvents ComboBoxMultiRouteMeasurementOption As System.Windows.Forms.ComboBox
 
     ''' <summary>
     ''' The fields below are plain Private, not WithEvents, so no Handles clause can attach to them.
@@ -57,7 +57,5 @@ Partial Public Class FormMultiPointRoutingAero
     ''' fields are False.
     ''' </summary>
     Private _sis As Desktop
-    Private _fromAttributeY As String
-    Private _toAttributeY As String
     Private _routingOption As RoutingOption
 End Class

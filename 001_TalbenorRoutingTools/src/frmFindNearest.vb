@@ -66,7 +66,7 @@ Public Class frmFindNearest
         _maxSnapToNetwork = adjustedRadius(_sis, _maxSnapToNetwork)
     End Sub
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
-        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
@@ -233,7 +233,7 @@ Public Class frmFindNearest
         End If
 
         ' finally DialogResult=OK and close the form
-        Me.DialogResult = Windows.Forms.DialogResult.OK
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub
     Private Function FindNearest(ByVal iOverlay As Integer, ByVal x1 As Double, ByVal y1 As Double, ByVal Formula As String, ByVal UseSelectedItem As Boolean, ByVal dDistanceLimit As Double, ByVal CreateLine As Boolean) As Double

@@ -180,7 +180,7 @@ Public Class frmIsochrones
             End If
         End If
 
-        Dim StartTime As Double = Timer
+        Dim StartTime As Double = DateAndTime.Timer
 
         Me.Cursor = Cursors.WaitCursor
 
@@ -490,7 +490,7 @@ Public Class frmIsochrones
         Call sisRedrawOn(_sis)
         _sis.Redraw(1)
 
-        Dim ElapsedTime As Double = Timer - StartTime
+        Dim ElapsedTime As Double = DateAndTime.Timer - StartTime
         If gvTimerOn Then
             MsgBox(Format(ElapsedTime, "0.00") & "s", vbInformation, "Timer")
         End If

@@ -103,7 +103,7 @@ Public Class frmMeasure
         End If
 
         Dim TimeEndedRouting As Double
-        Dim TimeStartedRouting As Double = Timer
+        Dim TimeStartedRouting As Double = DateAndTime.Timer
         Me.Cursor = Cursors.WaitCursor
 
         Dim n As Double = -1
@@ -122,7 +122,7 @@ Public Class frmMeasure
         End Try
 
         Me.Cursor = Cursors.Default
-        TimeEndedRouting = Timer
+        TimeEndedRouting = DateAndTime.Timer
         If gvTimerOn Then MsgBox(Format(TimeEndedRouting - TimeStartedRouting, "0.00") & "s", MsgBoxStyle.Information, "Timer")
 
         ' MeasureRoute's result is treated as the route cost, and anything below 1e-06 (zero,

@@ -231,7 +231,7 @@ Partial Public Class frmSettings
         If Not String.IsNullOrWhiteSpace(Flag) Then
             If pComboBox.SelectedItem = Scheme Then
                 For Each x As Control In pGroupBox.Controls
-                    If x.GetType Is GetType(Windows.Forms.TextBox) Then
+                    If x.GetType Is GetType(System.Windows.Forms.TextBox) Then
                         If x.Tag = Flag Then
                             x.Enabled = UseInExpression
                             Exit For

@@ -24,6 +24,10 @@ Module globals
     Public Const OUTPUT_IN_SECONDS As Integer = 1
     Public Const TIME_DECIMAL_MINUTES As Integer = 0
     Public Const TIME_MINUTES_AND_SECONDS As Integer = 1
+    Public Enum enumTimeOutputFormat
+        ToDecimalMinutes = TIME_DECIMAL_MINUTES
+        ToMinsSecs = TIME_MINUTES_AND_SECONDS
+    End Enum
 
     Public gvTimerOn As Boolean = False
     Public Const MAKE_LINKS_AUTOMATIC As Integer = 1
@@ -971,6 +975,18 @@ Module globals
         Next
         cb.Enabled = True
         cb.Sorted = True
+    End Sub
+
+    ''' <summary>
+    ''' Lists every overlay in number order, so a SelectedIndex is an overlay number, and selects
+    ''' the one named savedName when there is one.
+    ''' </summary>
+    Public Sub PopulateOverlayCombo(ByVal Sis As Desktop, ByVal cb As ComboBox, ByVal savedName As String)
+        cb.Items.Clear()
+        For i As Integer = 0 To Sis.GetInt(4, 0, "_nOverlay&") - 1
+            cb.Items.Add(Sis.GetStr(5, i, "_name$"))
+        Next
+        cb.SelectedIndex = cb.Items.IndexOf(savedName)
     End Sub
 
     ''' <summary>
