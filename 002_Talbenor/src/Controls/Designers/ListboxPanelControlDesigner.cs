@@ -167,9 +167,9 @@ namespace Talbenor.Controls.Designers
 
 				newListBoxEntry.RelatedPanel = newPanel;
 
-				for(int i=0; i<lEntryToAdd.RelatedPanel.Controls.Count; ++i)
+				while(lEntryToAdd.RelatedPanel.Controls.Count > 0)
 				{
-					newPanel.Controls.Add(lEntryToAdd.RelatedPanel.Controls[i]);
+					newPanel.Controls.Add(lEntryToAdd.RelatedPanel.Controls[0]);
 				}
 
 				// add changes for mControl, otherwise won't be persisted
@@ -385,7 +385,7 @@ namespace Talbenor.Controls.Designers
 								mnMouseOverListboxEntryIndex = -1;
 							}
 					
-							mnCurrentlyActiveListBoxIndex = mnMouseOverListboxEntryIndex;
+							mnCurrentlyActiveListBoxIndex = lnIdx;
 					
 							if(lbRefreshUI)
 							{
@@ -472,7 +472,7 @@ namespace Talbenor.Controls.Designers
 									mnMouseOverListboxEntryIndex = -1;
 								}
 					
-								mnCurrentlyActiveListBoxIndex = mnMouseOverListboxEntryIndex;
+								mnCurrentlyActiveListBoxIndex = lnIdx;
 								mControl.SplitContainer.Panel2.Refresh();
 					
 								// add changes for mControl, otherwise won't be persisted
@@ -575,7 +575,7 @@ namespace Talbenor.Controls.Designers
 						RemoveItem(0, false);
 					}
 
-					mnMouseOverListboxEntryIndex = mnCurrentlyActiveListBoxIndex;
+					mnMouseOverListboxEntryIndex = --mnCurrentlyActiveListBoxIndex;
 					mControl.ListBoxItems[mnCurrentlyActiveListBoxIndex].RelatedPanel.BringToFront();
 
 					m_changeService.OnComponentChanged(mControl.MainPanel, TypeDescriptor.GetProperties(mControl.MainPanel)["Controls"], null, null);
