@@ -178,7 +178,8 @@ namespace Talbenor.Tests
                 Assert.Empty(d.Dialogs);
                 Assert.Equal(new[] { "B", "A", "C" }, d.Entries());
                 Assert.Equal(new[] { "B", "A", "C" }, d.Control.Listbox.Items.Cast<object>().Select(o => o.ToString()));
-                Assert.Equal(d.Control.ListBoxItems.Select(e => e.RelatedPanel).OrderBy(p => p.Name), d.Control.MainPanel.Controls.Cast<Control>().OrderBy(p => p.Name));
+                Assert.True(new HashSet<Control>(d.Control.ListBoxItems.Select(e => e.RelatedPanel)).SetEquals(d.Control.MainPanel.Controls.Cast<Control>()));
+                Assert.Same(d.Panel(1), d.Control.MainPanel.Controls[0]);
             }, "A", "B", "C");
         }
 

@@ -633,7 +633,7 @@ namespace Talbenor.Controls.Designers
 						RemoveItem(0, false);
 					}
 
-					mnMouseOverListboxEntryIndex = mnCurrentlyActiveListBoxIndex;
+					mnMouseOverListboxEntryIndex = ++mnCurrentlyActiveListBoxIndex;
 					mControl.ListBoxItems[mnCurrentlyActiveListBoxIndex].RelatedPanel.BringToFront();
 
 					m_changeService.OnComponentChanged(mControl.MainPanel, TypeDescriptor.GetProperties(mControl.MainPanel)["Controls"], null, null);
