@@ -244,7 +244,10 @@ namespace Talbenor.SIS.GisLink.Library
         private const string GmlNs = "http://www.opengis.net/gml";
         private const string OwnNs = "http://www.talbenor.com/ns";
 
-        /// <summary>AGMLExporter: writes overlay "index=N" as a GML 2 feature collection.</summary>
+        /// <summary>
+        /// AGMLExporter: writes overlay "index=N" as a GML 2 feature collection, each item's
+        /// attributes as elements of its feature (names encoded as XML names).
+        /// </summary>
         public void Export(string exporter, string file, string options)
         {
             if (exporter != "AGMLExporter") throw new GisLinkException("Unknown exporter " + exporter);
@@ -260,12 +263,15 @@ namespace Talbenor.SIS.GisLink.Library
                 var gml = new XmlDocument();
                 gml.Load(writer.Write(item.Geometry));
                 geom.AppendChild(doc.ImportNode(gml.DocumentElement, true));
+                foreach (var p in item.Properties.Where(p => !p.Key.StartsWith("_") && p.Value != null))
+                    feature.AppendChild(doc.CreateElement("ns", XmlConvert.EncodeLocalName(p.Key), OwnNs)).InnerText =
+                        p.Value is double ? ((double)p.Value).ToString("R", Inv) : Convert.ToString(p.Value, Inv);
             }
             Directory.CreateDirectory(Path.GetDirectoryName(Path.GetFullPath(file)));
             doc.Save(file);
         }
 
-        /// <summary>Reads a GML 2 file written as Export writes it into a new overlay at index.</summary>
+        /// <summary>Reads a GML 2 file written as Export writes it, attributes too, into a new overlay at index.</summary>
         public void ImportDataset(string file, int index)
         {
             int q = file.IndexOf('?');
@@ -281,7 +287,9 @@ namespace Talbenor.SIS.GisLink.Library
                 var geomNode = member.SelectSingleNode(".//*[namespace-uri()='" + GmlNs + "' and (local-name()='Polygon' or local-name()='MultiPolygon' or local-name()='LineString' or local-name()='MultiLineString' or local-name()='Point')]");
                 if (geomNode == null) continue;
                 var g = reader.Read(geomNode.OuterXml);
-                ds.Add(Map.ClassOf(g), g);
+                var item = ds.Add(Map.ClassOf(g), g);
+                foreach (XmlNode p in geomNode.ParentNode.ParentNode.ChildNodes)
+                    if (p is XmlElement && p != geomNode.ParentNode) item.Properties[XmlConvert.DecodeName(p.LocalName)] = Map.Typed(XmlConvert.DecodeName(p.LocalName), p.InnerText);
             }
             _map.InsertOverlay(index, Path.GetFileNameWithoutExtension(file), ds);
         }

@@ -93,6 +93,10 @@ namespace Talbenor.SIS.GisLink.Library
                 case 5: return OverlayAt(index).Properties;
                 case 6: return DatasetAt(index).Properties;
                 case 12: return _schema[index].Properties;
+                case 14:
+                    object band;
+                    if (_theme == null || !_theme.TryGetValue("band" + index, out band)) throw new GisLinkException("No theme band " + index);
+                    return (Dictionary<string, object>)band;
             }
             object bag;
             string key = type + ":" + index;
@@ -281,10 +285,12 @@ namespace Talbenor.SIS.GisLink.Library
             _map.InsertOverlay(index, name, ds);
         }
 
+        /// <summary>Removes the overlay; the items of a dataset no other overlay shows go with it.</summary>
         public void RemoveOverlay(int index)
         {
-            OverlayAt(index);
+            var ds = OverlayAt(index).Dataset;
             _map.RemoveOverlay(index);
+            if (!_map.Overlays.Any(o => o.Dataset == ds)) foreach (var item in ds.Items.ToList()) _map.DeleteItem(item);
         }
 
         public void GetOverlaySchema(int overlay, string schema)
@@ -511,11 +517,11 @@ namespace Talbenor.SIS.GisLink.Library
             return string.Join(separator, Enumerable.Range(0, c.Fields.Length).Select(f => Text(CursorValue(c, c.Position, f), nullText)));
         }
 
-        /// <summary>One field of up to count rows from the current one, joined by separator.</summary>
+        /// <summary>One field of up to count rows (0: all) from the current one, joined by separator.</summary>
         public string GetCursorValues(string cursor, int field, int count, string separator, string nullText)
         {
             var c = CursorNamed(cursor);
-            int end = Math.Min(c.Rows.Count, c.Position + count);
+            int end = count <= 0 ? c.Rows.Count : Math.Min(c.Rows.Count, c.Position + count);
             return string.Join(separator, Enumerable.Range(c.Position, Math.Max(0, end - c.Position)).Select(r => Text(CursorValue(c, r, field), nullText)));
         }
 
@@ -531,9 +537,11 @@ namespace Talbenor.SIS.GisLink.Library
 
         private Dictionary<string, object> _theme;
 
+        /// <summary>A theme of count bands on property; object type 14 is its bands.</summary>
         public void CreateIndividualTheme(string property, int count)
         {
             _theme = new Dictionary<string, object> { { "_type$", "Individual" }, { "_formula$", property }, { "_count&", count } };
+            for (int i = 0; i < count; i++) _theme["band" + i] = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
         }
 
         public void CreateLabelTheme(string property)
@@ -545,6 +553,7 @@ namespace Talbenor.SIS.GisLink.Library
         {
             if (_theme == null) throw new GisLinkException("No theme to store");
             _map.Nol.Put("ATheme", name, null);
+            _map.Themes[name] = _theme;
         }
 
         public void InsertOverlayTheme(int overlay, string theme, int position)
