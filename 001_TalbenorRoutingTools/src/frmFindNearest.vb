@@ -148,7 +148,7 @@ Public Class frmFindNearest
             Dim NextArgument As Integer
 
             ' GetPosEx returning 3 ends the loop with the start position in x1 and y1. A return of
-            ' 0 clears the prompt and rubber-band mode.
+            ' 0 clears the prompt and rubber-band mode and ends the command.
             Do
                 NextArgument = _sis.GetPosEx(x1, y1, z1)
                 If NextArgument = 3 Then Exit Do
@@ -156,6 +156,7 @@ Public Class frmFindNearest
                     _sis.SetStr(2, 0, "_ArgPrompt$", "")
                     _sis.SetInt(2, 0, "_RubberBandMode&", 0)
                     Me.Close()
+                    Return
                 End If
             Loop
 
