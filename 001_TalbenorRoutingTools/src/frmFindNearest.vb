@@ -499,6 +499,10 @@ Public Class frmFindNearest
         End If
     End Sub
 
+    Private Sub chkCreateLine_CheckedChanged(sender As Object, e As EventArgs) Handles chkCreateLine.CheckedChanged
+        _sis.SetProfileStr("RoutingTools::FindMyNearestCreateRoute$", CStr(chkCreateLine.Checked))
+    End Sub
+
     ''' <summary>
     ''' Only numeric entries are saved, so an "m:ss" time is not kept in the profile.
     ''' </summary>

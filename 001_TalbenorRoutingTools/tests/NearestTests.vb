@@ -40,6 +40,7 @@ Public Class NearestTests
                 Assert.Equal(590, made(0).Geometry.Length, 6)
                 Assert.Equal({"START", "FINISH"}, made.Skip(1).Select(Function(i) CStr(i.Properties("_text$"))).ToArray())
                 Assert.StartsWith("1" & vbTab & "Travel East along", directions)
+                Assert.Equal("True", host.App.Map.Profile.Get("RoutingTools::FindMyNearestCreateRoute$", ""))
             End Sub)
     End Sub
 

@@ -20,6 +20,7 @@ Public Class PluginHost
     Private ReadOnly _actions As New List(Of KeyValuePair(Of Type, Action(Of Form)))
     Private ReadOnly _seen As New HashSet(Of Form)
     Private WithEvents _timer As New System.Windows.Forms.Timer With {.Interval = 50}
+    Private ReadOnly _thread As Thread = Thread.CurrentThread
 
     Public Sub New(ParamArray maps() As String)
         Folder = Path.Combine(Path.GetTempPath(), "RoutingToolsTests", Guid.NewGuid().ToString("N"))
@@ -96,6 +97,8 @@ Public Class PluginHost
     End Function
 
     Private Sub Tick(sender As Object, e As EventArgs) Handles _timer.Tick
+        ' Under Mono a finished test's timer still ticks on the next test's thread: it leaves that test alone.
+        If Thread.CurrentThread IsNot _thread Then Return
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If Not f.Visible OrElse _seen.Contains(f) Then Continue For
             Dim text = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)

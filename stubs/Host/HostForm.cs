@@ -121,7 +121,9 @@ namespace Talbenor.SIS.GisLink.Host
             Desktop d;
             try { d = _app.NewDesktop(); }
             catch (GisLinkException ex) { MessageBox.Show(this, ex.Message, Text); return; }
-            b.Click(b, new SisClickArgs(d));
+            // A command that fails is reported and its desktop released; the host keeps running.
+            try { b.Click(b, new SisClickArgs(d)); }
+            catch (Exception ex) { d.Dispose(); MessageBox.Show(this, ex.Message, Text); }
             RefreshItems();
         }
 
