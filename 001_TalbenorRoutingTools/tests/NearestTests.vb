@@ -41,6 +41,13 @@ Public Class NearestTests
                 Assert.Equal({"START", "FINISH"}, made.Skip(1).Select(Function(i) CStr(i.Properties("_text$"))).ToArray())
                 Assert.StartsWith("1" & vbTab & "Travel East along", directions)
                 Assert.Equal("True", host.App.Map.Profile.Get("RoutingTools::FindMyNearestCreateRoute$", ""))
+
+                ' from the selected target: it is not its own nearest
+                host.App.Map.Selection.Clear()
+                host.App.Map.Selection.Add(host.Items("targets")(0))
+                host.App.Map.Profile.Set("RoutingTools::FindNearestUseSelectedItem$", "True")
+                Find(host, "10", False)
+                Assert.Equal("Nearest is 1.59 Km", host.Messages.Last())
             End Sub)
     End Sub
 
