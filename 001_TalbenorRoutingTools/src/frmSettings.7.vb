@@ -91,6 +91,7 @@ Partial Public Class frmSettings
             'Set overlay to a temporary one for Locus creation
             ' - as locus may not lie on the lowest (default) layer
             sis.CreateInternalOverlay("Spatial Filter", CShort(sOverlay))
+            sis.SetInt(4, 0, "_nDefaultOverlay&", sOverlay)
             Try
                 'create a boolean on the object list
                 sis.CreateBoolean("SelectedItems", 2)

@@ -1255,6 +1255,7 @@ Module globals
         End If
         GvOsrmDb = Sis.GetProfileStr("RoutingTools::Osrm::Database$", "")
         GvRoutePen = Sis.GetProfileStr("RoutingTools::RoutePen$", "P_SOLID_255:0:0_-40R_0")
+        TimeOutputFormat = If(Sis.GetProfileStr("RoutingTools::TimeFormat$", "MS") = "DM", enumTimeOutputFormat.ToDecimalMinutes, enumTimeOutputFormat.ToMinsSecs)
 
         originalFormulaCaching = Sis.GetInt(2, 0, "_FormulaCache&")
         ' The previous formula-cache value is kept in originalFormulaCaching before this

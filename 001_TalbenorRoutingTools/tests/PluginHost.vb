@@ -104,7 +104,7 @@ Public Class PluginHost
                 Messages.Add(CStr(text.GetValue(f)))
                 Dim buttons = DirectCast(f.GetType().GetField("buttons", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), System.Windows.Forms.Button())
                 Dim wanted As DialogResult = If(_answers.Count > 0, _answers.Dequeue(), buttons(0).DialogResult)
-                f.DialogResult = wanted
+                buttons.First(Function(b) b.DialogResult = wanted).PerformClick()
                 Continue For
             End If
             For i As Integer = 0 To _actions.Count - 1

@@ -1,7 +1,7 @@
 // Part of the host stand-in: evaluates the host's expressions (property names with their type
-// suffix, numbers, strings, arithmetic, comparisons, CASE WHEN ... END, Iif, Exists('name'))
-// on an object's properties. Property references and Exists tests become parameters, and
-// SQLite evaluates the rest.
+// suffix, numbers, strings, arithmetic, comparisons, CASE WHEN ... END, Iif, Exists('name') or
+// Exists("name"), Val(text)) on an object's properties. Property references and Exists tests
+// become parameters, and SQLite evaluates the rest.
 using System;
 using System.Collections.Generic;
 using System.Data.SQLite;
@@ -19,8 +19,18 @@ namespace Talbenor.SIS.GisLink.Library
         }
 
         private static readonly Regex Token = new Regex(
-            @"'(?:[^']|'')*'|(?<exists>Exists\s*\(\s*'(?<ename>[^']*)'\s*\))|(?<name>[A-Za-z_][A-Za-z0-9_]*(?:::[A-Za-z0-9_]+)*[#$&])",
+            @"'(?:[^']|'')*'|(?<exists>Exists\s*\(\s*(?<q>['""])(?<ename>.*?)\k<q>\s*\))|(?<name>[A-Za-z_][A-Za-z0-9_]*(?:::[A-Za-z0-9_]+)*[#$&])",
             RegexOptions.IgnoreCase);
+
+        /// <summary>Val(text): the number the text holds, else 0.</summary>
+        private class Val : SQLiteFunction
+        {
+            public override object Invoke(object[] args)
+            {
+                double d;
+                return double.TryParse(Convert.ToString(args[0], System.Globalization.CultureInfo.InvariantCulture), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, out d) ? d : 0.0;
+            }
+        }
 
         private static SQLiteConnection _connection;
         private static readonly Dictionary<string, Compiled> Cache = new Dictionary<string, Compiled>();
@@ -33,6 +43,7 @@ namespace Talbenor.SIS.GisLink.Library
             {
                 _connection = new SQLiteConnection("Data Source=:memory:");
                 _connection.Open();
+                _connection.BindFunction(new SQLiteFunctionAttribute("val", 1, FunctionType.Scalar), new Val());
             }
             c = new Compiled();
             var sql = new StringBuilder("SELECT ");
