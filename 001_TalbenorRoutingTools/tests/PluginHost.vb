@@ -106,8 +106,9 @@ Public Class PluginHost
                 _seen.Add(f)
                 Messages.Add(CStr(text.GetValue(f)))
                 Dim buttons = DirectCast(f.GetType().GetField("buttons", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), System.Windows.Forms.Button())
-                ' The box's buttons carry no DialogResult of their own: the first is clicked.
-                If _answers.Count > 0 Then f.DialogResult = _answers.Dequeue() Else buttons(0).PerformClick()
+                ' Mono's buttons carry no matching DialogResult: the answer picks the button by its text.
+                Dim wanted As String = If(_answers.Count > 0, _answers.Dequeue().ToString(), buttons(0).Text)
+                buttons.First(Function(b) b IsNot Nothing AndAlso b.Text.Replace("&", "") = wanted).PerformClick()
                 Continue For
             End If
             For i As Integer = 0 To _actions.Count - 1
