@@ -661,7 +661,7 @@ Module globals
 
     ''' <summary>
     ''' Angles are in degrees as returned by GetAngle, taken at the junction where the leg starts.
-    ''' An inward angle of 0 or less is read as the first leg and gives a compass heading instead of
+    ''' A negative inward angle (-1) is read as the first leg and gives a compass heading instead of
     ''' a turn.
     ''' </summary>
     Private Sub OutputSingleDirection(ByVal XmlO As System.Xml.XmlTextWriter, ByVal OutwardAngle As Double, ByVal InwardAngle As Double, ByVal RoadName As String, ByVal RoadNature As String, ByVal Distance As Double, ByVal bMetric As Boolean)
@@ -681,8 +681,7 @@ Module globals
                     InstructionText = "Travel along slip road"
             End Select
         Else
-            ' A real inward angle of exactly 0 also takes this branch.
-            If InwardAngle <= 0 Then
+            If InwardAngle < 0 Then
                 'First leg
                 If OutwardAngle >= 337.5 Or OutwardAngle <= 22.5 Then
                     ' Compass sectors are 45 degrees wide and centred on 0 (East), 90 (North), 180
@@ -745,14 +744,14 @@ Module globals
                     Else
                         InstructionText = "Turn sharp right on to "
                     End If
-                ElseIf AbsAngleDif >= 90 And AbsAngleDif < 135 Or AbsAngleDif >= 225 And AbsAngleDif < 270 Then
+                ElseIf AbsAngleDif >= 90 And AbsAngleDif < 135 Or AbsAngleDif > 225 And AbsAngleDif <= 270 Then
                     'Turn
                     If bLeft = True Then
                         InstructionText = "Turn left on to "
                     Else
                         InstructionText = "Turn right on to "
                     End If
-                ElseIf AbsAngleDif >= 135 And AbsAngleDif < 175 Or AbsAngleDif >= 185 And AbsAngleDif < 225 Then
+                ElseIf AbsAngleDif >= 135 And AbsAngleDif < 175 Or AbsAngleDif > 185 And AbsAngleDif <= 225 Then
                     'Bear left/right
                     If bLeft = True Then
                         InstructionText = "Bear left on to "
@@ -1255,6 +1254,7 @@ Module globals
         End If
         GvOsrmDb = Sis.GetProfileStr("RoutingTools::Osrm::Database$", "")
         GvRoutePen = Sis.GetProfileStr("RoutingTools::RoutePen$", "P_SOLID_255:0:0_-40R_0")
+        TimeOutputFormat = If(Sis.GetProfileStr("RoutingTools::TimeFormat$", "MS") = "MS", TIME_MINUTES_AND_SECONDS, TIME_DECIMAL_MINUTES)
 
         originalFormulaCaching = Sis.GetInt(2, 0, "_FormulaCache&")
         ' The previous formula-cache value is kept in originalFormulaCaching before this
