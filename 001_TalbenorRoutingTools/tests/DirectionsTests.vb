@@ -1,5 +1,3 @@
-Imports Talbenor.SIS.GisLink.Library
-
 Public Class DirectionsTests
     Private Shared ReadOnly SampleRoads As String = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "samples", "roads.geojson"))
 

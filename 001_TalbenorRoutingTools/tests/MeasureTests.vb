@@ -1,5 +1,3 @@
-Imports Talbenor.SIS.GisLink.Library
-
 Public Class MeasureTests
     ''' <summary>
     ''' From (0,0) to (2000,0): straight along a 2000 m local road (20 mph), or round a 3000 m
