@@ -744,14 +744,14 @@ Module globals
                     Else
                         InstructionText = "Turn sharp right on to "
                     End If
-                ElseIf AbsAngleDif >= 90 And AbsAngleDif < 135 Or AbsAngleDif > 225 And AbsAngleDif <= 270 Then
+                ElseIf AbsAngleDif >= 90 And AbsAngleDif < 135 Or AbsAngleDif >= 225 And AbsAngleDif <= 270 Then
                     'Turn
                     If bLeft = True Then
                         InstructionText = "Turn left on to "
                     Else
                         InstructionText = "Turn right on to "
                     End If
-                ElseIf AbsAngleDif >= 135 And AbsAngleDif < 175 Or AbsAngleDif > 185 And AbsAngleDif <= 225 Then
+                ElseIf AbsAngleDif >= 135 And AbsAngleDif < 175 Or AbsAngleDif >= 185 And AbsAngleDif < 225 Then
                     'Bear left/right
                     If bLeft = True Then
                         InstructionText = "Bear left on to "
