@@ -1049,8 +1049,8 @@ Public Class FormItinerary
             Else
                 sb.AppendFormat("{0},{1},{2:0.00},{3:0.00},{4:0.00}", id, location, x, y, length)
             End If
-            ' The cost column is left out only for SHORTEST_SIS.
-            If Not _routingOption.Mode = "SHORTEST_SIS" Then
+            ' The cost column is written only where outputCsvHeader names one.
+            If IsTimeBasedRouting(_routingOption.Mode) Or _routingOption.Mode.StartsWith("OWN_EXPRESSION") Then
                 sb.AppendFormat(",{0:0.00}", cost)
             End If
             sw.WriteLine(sb.ToString())
@@ -1433,6 +1433,9 @@ Public Class FormItinerary
             '- add legs between point and other points
             LabelPermutationsIcon.Image = My.Resources.info
             LabelPermutationsIcon.Visible = True
+            LabelProgress.Visible = True
+            ButtonStop.Visible = True
+            _counter = 0
             For i As Integer = 0 To _uniqueLocations.Count - 1
                 LabelProgress.Text = String.Format("Calculating itinerary legs from {0}", _uniqueLocations(i).locationName)
                 Application.DoEvents()

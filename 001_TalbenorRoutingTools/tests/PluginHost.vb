@@ -20,6 +20,7 @@ Public Class PluginHost
     Private ReadOnly _actions As New List(Of KeyValuePair(Of Type, Action(Of Form)))
     Private ReadOnly _seen As New HashSet(Of Form)
     Private WithEvents _timer As New System.Windows.Forms.Timer With {.Interval = 50}
+    Private ReadOnly _thread As Thread = Thread.CurrentThread
 
     Public Sub New(ParamArray maps() As String)
         Folder = Path.Combine(Path.GetTempPath(), "RoutingToolsTests", Guid.NewGuid().ToString("N"))
@@ -96,6 +97,8 @@ Public Class PluginHost
     End Function
 
     Private Sub Tick(sender As Object, e As EventArgs) Handles _timer.Tick
+        ' Under Mono an earlier test's timer can tick on a later test's thread: only the own thread's forms are answered.
+        If Thread.CurrentThread IsNot _thread Then Return
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If Not f.Visible OrElse _seen.Contains(f) Then Continue For
             Dim text = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
@@ -104,7 +107,7 @@ Public Class PluginHost
                 Messages.Add(CStr(text.GetValue(f)))
                 Dim buttons = DirectCast(f.GetType().GetField("buttons", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), System.Windows.Forms.Button())
                 Dim wanted As DialogResult = If(_answers.Count > 0, _answers.Dequeue(), buttons(0).DialogResult)
-                f.DialogResult = wanted
+                If wanted = DialogResult.None Then buttons(0).PerformClick() Else f.DialogResult = wanted
                 Continue For
             End If
             For i As Integer = 0 To _actions.Count - 1

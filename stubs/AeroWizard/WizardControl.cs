@@ -117,6 +117,7 @@ namespace AeroWizard
             if (_selected != null) _selected.Visible = false;
             _selected = page;
             page.Visible = true;
+            LayoutButtons();
             page.RaiseInitialize();
             UpdateButtons();
             SelectedPageChanged?.Invoke(this, EventArgs.Empty);
