@@ -688,6 +688,7 @@ Public Class frmPointToPoint
         cmd.CommandText = "SELECT COUNT(*) FROM FromPoints JOIN ToPoints ON FromPoints.ref = ToPoints.ref;"
 
         Dim reader As SQLiteDataReader = cmd.ExecuteReader
+        reader.Read()
         Dim NumRoutes As Integer = CInt(reader.Item(0))
 
         ' Close the database connection

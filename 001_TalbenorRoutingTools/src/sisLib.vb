@@ -162,8 +162,15 @@ Public Module sisLib
         Return -1
     End Function
 
+    ''' <summary>
+    ''' The route's cost, or 0 when there is no route.
+    ''' </summary>
     Public Function sisMeasureRoute(ByVal sis As Desktop, ByVal x1 As Double, ByVal y1 As Double, ByVal z1 As Double, ByVal x2 As Double, ByVal y2 As Double, ByVal z2 As Double, ByVal expression As String, ByVal filter As String, ByVal noGoLocus As String, ByVal createLine As Boolean) As Double
-        Return sis.MeasureRoute(x1, y1, z1, x2, y2, z2, expression, filter, noGoLocus, If(createLine, -1, 0))
+        Try
+            Return sis.MeasureRoute(x1, y1, z1, x2, y2, z2, expression, filter, noGoLocus, If(createLine, -1, 0))
+        Catch e As GisLinkException
+            Return 0
+        End Try
     End Function
 
     Public Function sisMultiRoute(ByVal sis As Desktop, ByVal listName As String, ByVal source As Integer, ByVal count As Integer, ByVal limit As Double, ByVal snapRadius As Double, ByVal expression As String, ByVal filter As String, ByVal noGoLocus As String) As String

@@ -63,8 +63,8 @@ namespace Talbenor.SIS.GisLink.Library
                 case "_id&": return item.Id;
                 case "_length#": return g == null ? 0.0 : g is Polygon || g is MultiPolygon ? g.Boundary.Length : g.Length;
                 case "_area#": return g == null ? 0.0 : g.Area;
-                case "_ox#": case "_olon#": return Origin(item).X;
-                case "_oy#": case "_olat#": return Origin(item).Y;
+                case "_ox#": case "_olon#": return g == null || g.IsEmpty ? null : (object)Origin(item).X;
+                case "_oy#": case "_olat#": return g == null || g.IsEmpty ? null : (object)Origin(item).Y;
                 case "_oz#": return 0.0;
                 case "_level&": return 0;
                 case "_pen$": return "";
@@ -442,7 +442,7 @@ namespace Talbenor.SIS.GisLink.Library
 
         private void OpenCursor(string name, List<MapItem> rows, string fields)
         {
-            _map.Cursors[name] = new Cursor { Rows = rows.Where(i => !i.Deleted).ToList(), Fields = fields.Split('\t') };
+            _map.Cursors[name] = new Cursor { Rows = rows.Where(i => !i.Deleted).ToList(), Fields = fields.Split(new[] { '\t' }, StringSplitOptions.RemoveEmptyEntries) };
         }
 
         public void OpenListCursor(string cursor, string list, string fields) { OpenCursor(cursor, ExistingList(list), fields); }
