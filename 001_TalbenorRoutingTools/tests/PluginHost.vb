@@ -20,6 +20,8 @@ Public Class PluginHost
     Private ReadOnly _actions As New List(Of KeyValuePair(Of Type, Action(Of Form)))
     Private ReadOnly _seen As New HashSet(Of Form)
     Private WithEvents _timer As New System.Windows.Forms.Timer With {.Interval = 50}
+    ' The newest host answers; an older host's timer can still tick on a later test's thread.
+    Private Shared _current As PluginHost
 
     Public Sub New(ParamArray maps() As String)
         Folder = Path.Combine(Path.GetTempPath(), "RoutingToolsTests", Guid.NewGuid().ToString("N"))
@@ -32,6 +34,7 @@ Public Class PluginHost
         Next
         App.AskPosition = Function(prompt As String) If(_positions.Count > 0, _positions.Dequeue(), Nothing)
         Plugin = Talbenor.SIS.GisLink.Host.Program.LoadPlugin(App, AppDomain.CurrentDomain.BaseDirectory)
+        _current = Me
         _timer.Start()
     End Sub
 
@@ -96,6 +99,10 @@ Public Class PluginHost
     End Function
 
     Private Sub Tick(sender As Object, e As EventArgs) Handles _timer.Tick
+        If _current IsNot Me Then
+            _timer.Stop()
+            Return
+        End If
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If Not f.Visible OrElse _seen.Contains(f) Then Continue For
             Dim text = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
