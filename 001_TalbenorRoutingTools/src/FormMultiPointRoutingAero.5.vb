@@ -142,7 +142,7 @@ Partial Public Class FormMultiPointRoutingAero
         Return rtnVal
     End Function
     Private Sub ComboBoxMeasurementOption_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxMeasurementOption.SelectedIndexChanged
-        SaveMeasurementOption(_sis, ComboBoxMeasurementOption, lblNoGoAreaMeasure)
+        SaveMeasurementOption(_sis, ComboBoxMeasurementOption, lblNoGoArea)
 
         _routingOption = DirectCast(ComboBoxMeasurementOption.SelectedItem, RoutingOption)
         ' Snapping in SIS is skipped for the straight-line and OSRM modes.

@@ -103,8 +103,7 @@ Public Class PluginHost
                 _seen.Add(f)
                 Messages.Add(CStr(text.GetValue(f)))
                 Dim buttons = DirectCast(f.GetType().GetField("buttons", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), System.Windows.Forms.Button())
-                Dim wanted As DialogResult = If(_answers.Count > 0, _answers.Dequeue(), buttons(0).DialogResult)
-                f.DialogResult = wanted
+                If _answers.Count > 0 Then f.DialogResult = _answers.Dequeue() Else buttons(0).PerformClick()
                 Continue For
             End If
             For i As Integer = 0 To _actions.Count - 1

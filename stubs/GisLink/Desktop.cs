@@ -391,11 +391,11 @@ namespace Talbenor.SIS.GisLink.Library
             if (l.Count > 0) _map.Current = l[l.Count - 1];
         }
 
-        /// <summary>1 intersection, 2 union, 3 difference of the two lists, in list order.</summary>
+        /// <summary>1 intersection, 2 union, 3 difference of the two lists, in list order; a list not made yet is empty.</summary>
         public void CombineLists(string result, string list1, string list2, int operation)
         {
-            var a = ExistingList(list1).ToList();
-            var b = ExistingList(list2).ToList();
+            var a = _map.List(list1).Where(i => !i.Deleted).ToList();
+            var b = _map.List(list2).Where(i => !i.Deleted).ToList();
             List<MapItem> r;
             switch (operation)
             {
