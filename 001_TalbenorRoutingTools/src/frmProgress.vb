@@ -13,6 +13,5 @@ Public Class frmProgress
 
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
         _cancelClicked = True
-        txtProgress.Text = "Cancelling..."
     End Sub
 End Class
