@@ -61,10 +61,7 @@ Public Module sisLib
     ''' A list that does not exist counts as empty.
     ''' </summary>
     Public Sub sisEmptyList(ByVal sis As Desktop, ByVal listName As String)
-        Try
-            sis.EmptyList(listName)
-        Catch e As GisLinkException
-        End Try
+        EmptyList(sis, listName)
     End Sub
 
     Public Function sisGetListSize(ByVal sis As Desktop, ByVal listName As String) As Integer

@@ -96,8 +96,9 @@ namespace Talbenor.SIS.GisLink.Library
                 if (d < bestD) { bestD = d; best = e; }
             }
             if (best == null || bestD > radius) return null;
-            double along = new LengthIndexedLine(best.Line).Project(p);
-            return new Place { Edge = best, T = along / best.Length, At = new LengthIndexedLine(best.Line).ExtractPoint(along) };
+            var line = new LengthIndexedLine(best.Line);
+            double along = line.Project(p);
+            return new Place { Edge = best, T = along / best.Length, At = line.ExtractPoint(along) };
         }
 
         /// <summary>Costs from a place to every node, with the edge each node was reached by.</summary>

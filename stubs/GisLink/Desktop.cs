@@ -346,12 +346,7 @@ namespace Talbenor.SIS.GisLink.Library
 
         public int GetListSize(string list) { return ExistingList(list).Count; }
 
-        public void OpenList(string list, int index)
-        {
-            var l = ExistingList(list);
-            if (index < 0 || index >= l.Count) throw new GisLinkException("No item " + index + " in list " + list);
-            _map.Current = l[index];
-        }
+        public void OpenList(string list, int index) { _map.Current = ListItem(list, index); }
 
         private MapItem ListItem(string list, int index)
         {
