@@ -94,6 +94,7 @@ Partial Public Class FormMultiPointRoutingAero
                     Catch ex As Exception
                         Me.Cursor = Cursors.Default
                         MsgBox("Unable to open file " + txtOutputFile.Text + vbCr + ex.Message, MsgBoxStyle.Exclamation, gvMsgBoxTitle)
+                        GroupBoxProgress.Visible = False
                         Return False
                     End Try
                 Else

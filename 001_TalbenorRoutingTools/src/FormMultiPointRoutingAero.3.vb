@@ -173,6 +173,7 @@ Partial Public Class FormMultiPointRoutingAero
     Private Sub cmdFromAddSelected_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdFromAddSelected.Click
         Try
             FromSnapRadius = CDbl(txtSnapRadiusFromPoints.Text)
+            _sis.SetProfileStr("RoutingTools::MultiPoint::SnapRadiusFrom$", txtSnapRadiusFromPoints.Text)
         Catch ex As Exception
             MsgBox("Snap Radius value is not a valid number", MsgBoxStyle.Exclamation, gvMsgBoxTitle)
             Exit Sub
@@ -185,6 +186,7 @@ Partial Public Class FormMultiPointRoutingAero
     Private Sub cmdFromAddAll_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdFromAddAll.Click
         Try
             FromSnapRadius = CDbl(txtSnapRadiusFromPoints.Text)
+            _sis.SetProfileStr("RoutingTools::MultiPoint::SnapRadiusFrom$", txtSnapRadiusFromPoints.Text)
         Catch ex As Exception
             MsgBox("Snap Radius value is not a valid number", MsgBoxStyle.Exclamation, gvMsgBoxTitle)
             Exit Sub
@@ -426,6 +428,7 @@ Partial Public Class FormMultiPointRoutingAero
     Private Sub cmdToAddAll_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdToAddAll.Click
         Try
             ToSnapRadius = CDbl(txtSnapRadiusToPoints.Text)
+            _sis.SetProfileStr("RoutingTools::MultiPoint::SnapRadiusTo$", txtSnapRadiusToPoints.Text)
         Catch ex As Exception
             MsgBox("Snap Radius value is not a valid number", MsgBoxStyle.Exclamation, gvMsgBoxTitle)
             Exit Sub
@@ -437,6 +440,7 @@ Partial Public Class FormMultiPointRoutingAero
     Private Sub cmdToAddSelected_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdToAddSelected.Click
         Try
             ToSnapRadius = CDbl(txtSnapRadiusToPoints.Text)
+            _sis.SetProfileStr("RoutingTools::MultiPoint::SnapRadiusTo$", txtSnapRadiusToPoints.Text)
         Catch ex As Exception
             MsgBox("Snap Radius value is not a valid number", MsgBoxStyle.Exclamation, gvMsgBoxTitle)
             Exit Sub
@@ -561,9 +565,9 @@ Partial Public Class FormMultiPointRoutingAero
         Dim MaxClosest As Integer
 
         ' A value of -1 means no distance limit. When a limit is set it is entered in km and
-        ' stored in metres, e.g. 10 becomes 10000.
+        ' stored in metres, e.g. 10 becomes 10000. Only the individual mode shows and uses it.
         ModifiedDistance = -1
-        If chkLimit.Checked Then    ' Endpoint limit is set
+        If chkLimit.Checked And RadioButtonMeasureRoute.Checked Then    ' Endpoint limit is set
             Try
                 ModifiedDistance = CDbl(txtLimit.Text) * 1000 'Value is specified in kms and then has to be converted to metres
             Catch ex As Exception

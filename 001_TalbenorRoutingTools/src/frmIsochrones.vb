@@ -1123,6 +1123,10 @@ Public Class frmIsochrones
                         CopyIsosToNewOverlay(isoOverlay, "Isochrone: point id:" & attribute & " limit:" & Limits(i))
                     Next
                 Next
+
+                _sis.CreatePropertyFilter("IsoFilter", "Type$='Intersection'")
+                CopyIsosToNewOverlay(isoOverlay, "Isochrones: Intersection")
+
                 _sis.RemoveOverlay(isoOverlay)
 
             Case 2 'Each overlay per point

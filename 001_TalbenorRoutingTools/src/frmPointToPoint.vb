@@ -270,6 +270,12 @@ Public Class frmPointToPoint
                 DisposeOfDatabase(dbName)
 
                 Me.Close()
+            Else
+                _sis.CloseCursor("FromCursor")
+                _sis.CloseCursor("ToCursor")
+                oForm.Close()
+                oForm = Nothing
+                DisposeOfDatabase(dbName)
             End If
 
         End If

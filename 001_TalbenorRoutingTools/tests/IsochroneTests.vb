@@ -116,6 +116,18 @@ Public Class IsochroneTests
     End Sub
 
     <Fact>
+    Public Sub EachOnASeparateOverlayKeepsTheIntersection()
+        PluginHost.Run(
+            Sub()
+                Dim host As New PluginHost("roads", Block, "points", Collection(Point(0, 0), Point(1000, 1000)))
+                Run(host, "1", intersect:=True, output:=1)
+                Assert.Equal({"roads", "points", "Isochrone: point id:1 limit:1", "Isochrone: point id:2 limit:1", "Isochrones: Intersection"},
+                             host.App.Map.Overlays.Select(Function(o) o.Name))
+                Assert.Equal("Intersection", host.Items("Isochrones: Intersection").Single().Properties("Type$"))
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub FillingThroughGmlKeepsTheAttributes()
         PluginHost.Run(
             Sub()

@@ -64,7 +64,7 @@ Public Class MultiPointTests
     End Sub
 
     ''' <summary>The individual branch: overlays from/to, Name$ on both, every point, then finish.</summary>
-    Private Shared Sub Individual(host As PluginHost, measure As String, finish As Action(Of Form))
+    Private Shared Sub Individual(host As PluginHost, measure As String, finish As Action(Of Form), Optional snapRadius As String = Nothing)
         Run(host,
             Sub(f)
                 C(Of RadioButton)(f, "RadioButtonMeasureRoute").Checked = True
@@ -73,6 +73,10 @@ Public Class MultiPointTests
                 NextPage(f)
                 Pick(f, "cbFromAtt", "Name$") : Pick(f, "cbToAtt", "Name$")
                 NextPage(f)
+                If snapRadius IsNot Nothing Then
+                    C(Of TextBox)(f, "txtSnapRadiusFromPoints").Text = snapRadius
+                    C(Of TextBox)(f, "txtSnapRadiusToPoints").Text = snapRadius
+                End If
                 C(Of Button)(f, "cmdFromAddAll").PerformClick() : C(Of Button)(f, "cmdToAddAll").PerformClick()
                 NextPage(f)
                 finish(f)
@@ -131,6 +135,25 @@ Public Class MultiPointTests
                               """B"",""D"", 1000.00, 1600.00,0.00, 1100.00,500.00"}, File.ReadAllLines(csv))
                 Assert.Equal({"A-C 2000", "A-D 1500", "B-C 1500", "B-D 1000"}, Lines(host))
                 Assert.Equal({"A", "C", "D", "B"}, Routes(host).Where(Function(i) i.Class = "Point").Select(Function(i) CStr(i.Properties("Location$"))).ToArray())
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub IndividualKeepsTheTypedSnapRadii()
+        PluginHost.Run(
+            Sub()
+                ' A and C stand 30 m off the roads: the default radius of 5 m does not reach them.
+                Dim host As New PluginHost("roads", Roads, "from", Collection(Point(100, 30, "Name$", "A")), "to", Collection(Point(1130, 1000, "Name$", "C")))
+                Dim csv = Path.Combine(host.Folder, "out.csv")
+                For Each radius In {"50", Nothing}
+                    File.Delete(csv)
+                    Individual(host, "Shortest Distance using SIS", Sub(f)
+                                                                        Output(f, csv, False)
+                                                                        NextPage(f)
+                                                                    End Sub, radius)
+                    Assert.Equal({"A,C"}, Pairs(csv))
+                Next
+                Assert.Empty(host.Messages)
             End Sub)
     End Sub
 
@@ -298,9 +321,10 @@ Public Class MultiPointTests
                         Assert.False(wizard.NextButton.Enabled)
                         C(Of TextBox)(f, "TextBoxMultiToRadius").Text = "2"
                         NextPage(f)
-                        Output(f, badFile, False)
+                        Output(f, badFile, False) : Limits(f, "x", "")
                         NextPage(f)
                         Assert.Equal("FinishPage1", Page(f))
+                        Assert.False(C(Of GroupBox)(f, "GroupBoxProgress").Visible)
                         wizard.CancelButton.PerformClick()
                     End Sub)
                 Assert.StartsWith("Unable to open file " & badFile, host.Messages.Last())

@@ -222,6 +222,10 @@ Public Class PointsTests
                 Assert.Equal({"From and To overlay and attribute not selected", "No matches found"}, host.Messages.Take(2).ToArray())
                 Assert.StartsWith("SQLite error encountered: ", host.Messages(2))
                 Assert.Contains("duplicate column name: y", host.Messages(2))
+                Assert.DoesNotContain(Application.OpenForms.Cast(Of Form)(), Function(o) TypeOf o Is frmProgress)
+                Assert.Empty(host.App.Map.Cursors)
+                Dim appData = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
+                Assert.DoesNotContain(Directory.GetDirectories(appData), Function(d) File.Exists(Path.Combine(d, "MatchPoints.db3")))
             End Sub)
     End Sub
 End Class
