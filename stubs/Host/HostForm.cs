@@ -33,6 +33,9 @@ namespace Talbenor.SIS.GisLink.Host
             var form = new HostForm(app);
             form.Plugin = LoadPlugin(app, AppDomain.CurrentDomain.BaseDirectory);
             form.BuildRibbon();
+            // An error in an event of any window (a plug-in's modal or modeless form too) is
+            // reported, as a ribbon click's is, and the host keeps running.
+            Application.ThreadException += (s, e) => MessageBox.Show(form, e.Exception.Message, form.Text);
             Application.Run(form);
         }
 
