@@ -269,7 +269,9 @@ Public Class SettingsTests
         PluginHost.Run(
             Sub()
                 Dim chain = Link({0, 0, 1000, 0}, "SpeedLimit#", 30, "Surface$", "Asphalt").Replace("""Link""", """SeedChain""")
-                Dim host As New PluginHost("roads", Collection(Link({0, 0, 500, 0}), Link({500, 0, 1000, 0}), Link({500, 0, 500, 500}), chain))
+                Dim host As New PluginHost("roads", Collection(Link({0, 0, 500, 0}), Link({500, 0, 1000, 0}, "_bAuto&", 0), Link({500, 0, 500, 500}), chain))
+                ' Routing takes automatic links only: (1000, 0) snaps to (500, 0) until Make Links.
+                Assert.Equal("500 metres", Measure(host, "Shortest Distance using SIS", 0, 1000))
                 host.OnForm(Of frmSettings)(
                     Sub(f)
                         host.OnForm(Of frmOverlays)(
@@ -288,9 +290,10 @@ Public Class SettingsTests
                         Press(f, "cmdClose")
                     End Sub)
                 host.Click("Settings")
+                Assert.Equal("1.00 Km", Measure(host, "Shortest Distance using SIS", 0, 1000))
 
                 Dim links = host.Items("roads").Where(Function(i) i.Class = "Link").ToList()
-                Assert.Equal({"'Automatic' set to true on 3 links", "Attributes coped from 1 chains"}, host.Messages)
+                Assert.Equal({"500 metres", "'Automatic' set to true on 3 links", "Attributes coped from 1 chains", "1.00 Km"}, host.Messages)
                 Assert.All(links, Sub(l) Assert.Equal(-1, CInt(l.Properties("_bAuto&"))))
                 Assert.Equal({30.0, 30.0}, links.Take(2).Select(Function(l) CDbl(l.Properties("SpeedLimit#"))))
                 Assert.False(links(2).Properties.ContainsKey("SpeedLimit#"))

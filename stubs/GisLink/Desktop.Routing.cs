@@ -1,8 +1,9 @@
 // Part of the host stand-in's Desktop: routing over the map's Link items. The network is the
-// links that pass the named filter, joined where their end points meet; a link's cost is the
-// cost expression on its properties; positions snap onto the nearest link and part links cost
-// their share; links in the no-go locus are left out; Dijkstra finds the cheapest paths. An
-// {"OSRM":{"File":...}} expression routes over the links of that file instead.
+// automatic links (_bAuto& not 0, or not given) that pass the named filter, joined where their
+// end points meet; a link's cost is the cost expression on its properties; positions snap onto
+// the nearest link and part links cost their share; links in the no-go locus are left out;
+// Dijkstra finds the cheapest paths. An {"OSRM":{"File":...}} expression routes over the links
+// of that file instead.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -235,8 +236,15 @@ namespace Talbenor.SIS.GisLink.Library
         {
             var f = Filter(filter);
             var locus = LocusNamed(noGo);
-            var links = _map.VisibleItems().Where(i => i.Class == "Link" && f(i) && (locus == null || !locus.Test(i.Geometry))).ToList();
+            var links = _map.VisibleItems().Where(i => i.Class == "Link" && Automatic(i) && f(i) && (locus == null || !locus.Test(i.Geometry))).ToList();
             return new Network(links, item => Expression.Number(expression, n => ItemProperty(item, n)));
+        }
+
+        /// <summary>Routing uses automatic links only: _bAuto&amp; not 0, or not given.</summary>
+        private static bool Automatic(MapItem link)
+        {
+            object v;
+            return !link.Properties.TryGetValue("_bAuto&", out v) || v == null || Convert.ToInt64(v, Invariant) != 0;
         }
 
         private static bool IsOsrm(string expression)
