@@ -8,12 +8,13 @@ Public Class IsochroneTests
 
     ''' <summary>Selects the points, fills in the form as given and presses OK.</summary>
     Private Shared Sub Run(host As PluginHost, limits As String, Optional fillResolution As String = Nothing, Optional concentric As Boolean = False,
-                           Optional intersect As Boolean = False, Optional output As Integer = 0)
+                           Optional intersect As Boolean = False, Optional output As Integer = 0, Optional buffer As String = Nothing)
         host.App.Map.Selection.AddRange(host.Items("points"))
         host.OnForm(Of frmIsochrones)(
             Sub(f)
                 PluginHost.Ctl(Of TextBox)(f, "txtTimes").Text = limits
                 PluginHost.Ctl(Of TextBox)(f, "txtSnapRadius").Text = "10"
+                If buffer IsNot Nothing Then PluginHost.Ctl(Of TextBox)(f, "txtBuffer").Text = buffer
                 If fillResolution IsNot Nothing Then
                     PluginHost.Ctl(Of CheckBox)(f, "chkFillArea").Checked = True
                     PluginHost.Ctl(Of TextBox)(f, "txtResolution").Text = fillResolution
@@ -112,6 +113,19 @@ Public Class IsochroneTests
                 Assert.False(meet.Properties.ContainsKey("FromItem&"))
                 Assert.True(meet.Geometry.Covers(Geometry.DefaultFactory.CreatePoint(New Coordinate(1000, 0))))
                 Assert.DoesNotContain(host.App.Map.Overlays, Function(o) o.Name = "Isochrones")
+            End Sub)
+    End Sub
+
+    ''' <summary>With no buffer the isochrone is the roads reached, each once: 1 km either way from 1500.</summary>
+    <Fact>
+    Public Sub WithNoBufferTheIsochroneIsTheRoadsReached()
+        PluginHost.Run(
+            Sub()
+                Dim host As New PluginHost("roads", Road, "points", Collection(Point(1500, 0)))
+                Run(host, "1", buffer:="0")
+                Dim reached = host.App.Map.Overlays.SelectMany(Function(o) o.Dataset.Items).Single(Function(i) i.Properties.ContainsKey("IsochroneLimit$")).Geometry
+                Assert.Equal(2000, reached.Length, 6)
+                Assert.Equal(New Envelope(500, 2500, 0, 0), reached.EnvelopeInternal)
             End Sub)
     End Sub
 

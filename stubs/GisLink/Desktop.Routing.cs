@@ -208,15 +208,26 @@ namespace Talbenor.SIS.GisLink.Library
             foreach (var e in Edges)
             {
                 double a = dist[e.A], b = dist[e.B];
+                // The spans (shares of the edge) reached from A, from B and, on the start edge,
+                // from the place; overlapping spans are joined so each piece goes in once.
+                var spans = new List<double[]>();
                 if (e == from.Edge)
                 {
                     double lo = Math.Max(0, from.T - limit / e.Cost), hi = Math.Min(1, from.T + limit / e.Cost);
                     if (e.Cost == 0) { lo = 0; hi = 1; }
-                    parts.Add(Line(e, lo, hi));
+                    spans.Add(new[] { lo, hi });
                 }
-                if (a + e.Cost <= limit || b + e.Cost <= limit) { parts.Add(e.Line); continue; }
-                if (!double.IsInfinity(a) && e.Cost > 0) parts.Add(Line(e, 0, Math.Min(1, (limit - a) / e.Cost)));
-                if (!double.IsInfinity(b) && e.Cost > 0) parts.Add(Line(e, Math.Max(0, 1 - (limit - b) / e.Cost), 1));
+                if (a + e.Cost <= limit || b + e.Cost <= limit) spans.Add(new[] { 0.0, 1.0 });
+                if (!double.IsInfinity(a) && e.Cost > 0) spans.Add(new[] { 0, Math.Min(1, (limit - a) / e.Cost) });
+                if (!double.IsInfinity(b) && e.Cost > 0) spans.Add(new[] { Math.Max(0, 1 - (limit - b) / e.Cost), 1 });
+                double[] span = null;
+                foreach (var s in spans.OrderBy(p => p[0]))
+                {
+                    if (span != null && s[0] <= span[1]) { span[1] = Math.Max(span[1], s[1]); continue; }
+                    if (span != null) parts.Add(Line(e, span[0], span[1]));
+                    span = s;
+                }
+                if (span != null) parts.Add(span[0] == 0 && span[1] == 1 ? e.Line : Line(e, span[0], span[1]));
             }
             parts.RemoveAll(l => l == null || l.Length <= 0);
             return Map.Factory.CreateMultiLineString(parts.ToArray());
