@@ -109,6 +109,7 @@ Public Class IsochroneTests
                 Next
                 ' Both corners where the 1 km areas meet, with no point's identifier.
                 Dim meet = inner(2)
+                Assert.Equal({"Polygon", "Polygon"}, {meet.Class, outer(2).Class})
                 Assert.Equal(2, meet.Geometry.NumGeometries)
                 Assert.False(meet.Properties.ContainsKey("FromItem&"))
                 Assert.True(meet.Geometry.Covers(Geometry.DefaultFactory.CreatePoint(New Coordinate(1000, 0))))

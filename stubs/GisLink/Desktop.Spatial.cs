@@ -6,6 +6,7 @@ using System.IO;
 using System.Linq;
 using System.Xml;
 using NetTopologySuite.Geometries;
+using NetTopologySuite.Geometries.Utilities;
 using NetTopologySuite.LinearReferencing;
 using NetTopologySuite.Operation.Distance;
 using NetTopologySuite.Operation.Union;
@@ -211,7 +212,11 @@ namespace Talbenor.SIS.GisLink.Library
             MapItem source = items[0];
             switch (operation)
             {
-                case 1: g = items.Skip(1).Aggregate(items[0].Geometry, (a, i) => a.Intersection(i.Geometry)); break;
+                case 1:
+                    g = items.Skip(1).Aggregate(items[0].Geometry, (a, i) => a.Intersection(i.Geometry));
+                    // The intersection of areas is an area: where they only touch (lines, points) is left out.
+                    g = Map.Factory.BuildGeometry(PolygonExtracter.GetPolygons(g));
+                    break;
                 case 2: g = UnaryUnionOp.Union(items.Select(i => i.Geometry).ToList()); break;
                 case 4:
                     source = items[items.Count - 1];
