@@ -6,7 +6,7 @@ Public Class NearestTests
     ' road whose link is not automatic.
     Private Shared ReadOnly Roads As String = Collection(
         Link({0, 0, 1000, 0}, "_bAuto&", -1), Link({0, 200, 1000, 200}, "_bAuto&", -1), Link({1000, 0, 1000, 200}, "_bAuto&", -1),
-        Link({0, 100000, 1000, 100000}))
+        Link({0, 100000, 1000, 100000}, "_bAuto&", 0))
     Private Shared ReadOnly Targets As String = Collection(Point(10, 195, "Name$", "Across"), Point(600, 5, "Name$", "Along"))
 
     Private Shared Sub Find(host As PluginHost, radius As String, createLine As Boolean)

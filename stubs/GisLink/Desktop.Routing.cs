@@ -247,15 +247,8 @@ namespace Talbenor.SIS.GisLink.Library
         {
             var f = Filter(filter);
             var locus = LocusNamed(noGo);
-            var links = _map.VisibleItems().Where(i => i.Class == "Link" && Automatic(i) && f(i) && (locus == null || !locus.Test(i.Geometry))).ToList();
+            var links = _map.VisibleItems().Where(i => i.Class == "Link" && Convert.ToInt64(ItemProperty(i, "_bAuto&"), Invariant) != 0 && f(i) && (locus == null || !locus.Test(i.Geometry))).ToList();
             return new Network(links, item => Expression.Number(expression, n => ItemProperty(item, n)));
-        }
-
-        /// <summary>Routing uses automatic links only: _bAuto&amp; not 0, or not given.</summary>
-        private static bool Automatic(MapItem link)
-        {
-            object v;
-            return !link.Properties.TryGetValue("_bAuto&", out v) || v == null || Convert.ToInt64(v, Invariant) != 0;
         }
 
         private static bool IsOsrm(string expression)

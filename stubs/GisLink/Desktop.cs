@@ -69,7 +69,7 @@ namespace Talbenor.SIS.GisLink.Library
                 case "_level&": return 0;
                 case "_pen$": return "";
                 case "_brush$": return "";
-                case "_bauto&": return item.Class == "Link" ? (object)0 : null;
+                case "_bauto&": return item.Class == "Link" ? (object)-1 : null;
                 case "_attributes$": return string.Join(" ", item.Properties.Keys.Where(k => !k.StartsWith("_")));
             }
             return null;
