@@ -88,8 +88,8 @@ namespace Talbenor.Controls.Designers
 
         protected override void WndProc(ref Message m)
         {
-            // LB_ADDSTRING is declared but not in this test, so plain adds raise no ItemsChanged.
-            if (m.Msg == LB_INSERTSTRING || m.Msg == LB_DELETESTRING || m.Msg == LB_RESETCONTENT )
+            // Adding, inserting, deleting and clearing entries all raise ItemsChanged.
+            if (m.Msg == LB_ADDSTRING || m.Msg == LB_INSERTSTRING || m.Msg == LB_DELETESTRING || m.Msg == LB_RESETCONTENT )
             {
                 LBMsgEventArgsArgs b = new LBMsgEventArgsArgs(m.Msg);
                 OnItemChanged(b);
