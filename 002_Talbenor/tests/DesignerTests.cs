@@ -122,6 +122,29 @@ namespace Talbenor.Tests
                 throw new Exception(failure.Message, failure);
         }
 
+        private sealed class DrawnList : Talbenor.Windows.Controls.ListBox
+        {
+            public void Draw(DrawItemEventArgs e)
+            {
+                OnDrawItem(e);
+            }
+        }
+
+        [Fact]
+        public void ScrolledListDrawsEntryInTheRowItIsShownIn()
+        {
+            using (DrawnList list = new DrawnList())
+            using (Bitmap row = new Bitmap(120, 25))
+            using (Graphics g = Graphics.FromImage(row))
+            {
+                list.Items.AddRange(new object[] { "A", "B", "C", "D", "E", "Directions" });
+                g.Clear(Color.White);
+                // Scrolled down five rows: entry 5 is the top visible row.
+                list.Draw(new DrawItemEventArgs(g, SystemFonts.DefaultFont, new Rectangle(0, 0, 120, 25), 5, DrawItemState.None));
+                Assert.Contains(Enumerable.Range(0, 120 * 25), i => row.GetPixel(i % 120, i / 120).R < 128);
+            }
+        }
+
         [Fact]
         public void AddMakesEntryWithNamedPanel()
         {

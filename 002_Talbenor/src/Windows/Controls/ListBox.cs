@@ -45,8 +45,8 @@ namespace Talbenor.Windows.Controls
             this.DrawMode = DrawMode.OwnerDrawFixed;
         }
         /// <summary>
-        /// The target row is computed from e.Index * ItemHeight, not from e.Bounds, so it ignores
-        /// scrolling: with height 25, item 3 is always drawn at y = 75.
+        /// The target row is computed from e.Bounds.Y, so it follows scrolling: with height 25,
+        /// item 3 is drawn at y = 75 only while item 0 is the top visible row.
         /// </summary>
         protected void DrawImage(DrawItemEventArgs e, int lnSrcImgIndex, int lnTargetRectRenderIndex)
         {
@@ -54,7 +54,7 @@ namespace Talbenor.Windows.Controls
 
             // The full client width is used, so the image stretches across the whole row whatever
             // its own size.
-            Rectangle loTargetRectSrc = new Rectangle(0, e.Index * ItemHeight, this.ClientSize.Width, ItemHeight);
+            Rectangle loTargetRectSrc = new Rectangle(0, e.Bounds.Y, this.ClientSize.Width, ItemHeight);
             RectangleF loSrcRect = new RectangleF(0, 0, loImage.Width, loImage.Height);
             RectangleF loTargetRect = new RectangleF(loTargetRectSrc.X, loTargetRectSrc.Y, loTargetRectSrc.Width, loTargetRectSrc.Height);
 
@@ -88,7 +88,7 @@ namespace Talbenor.Windows.Controls
 
                 // Text is centred vertically: with height 25 and a 13-pixel font it starts at row
                 // top + 12.5 - 6.5 = row top + 6.
-                RectangleF loItemRect = new Rectangle(0, e.Index * ItemHeight, this.ClientSize.Width, ItemHeight);
+                RectangleF loItemRect = new Rectangle(0, e.Bounds.Y, this.ClientSize.Width, ItemHeight);
 
                 e.Graphics.DrawString(this.Items[e.Index].ToString(), e.Font, Brushes.Black,
                     new PointF(
