@@ -30,12 +30,12 @@ namespace Talbenor.Windows.Controls
             return lbRetVal;
         }
         /// <summary>
-        /// Returns null for anything that is not a ListBoxEntry, whatever the destination type.
+        /// Builds an InstanceDescriptor for a ListBoxEntry; other values and destination types go to the base converter.
         /// </summary>
         public override object ConvertTo(ITypeDescriptorContext context, System.Globalization.CultureInfo culture, object value, Type destinationType)
         {
             InstanceDescriptor loInsDes = null;
-            if (value is ListBoxEntry)
+            if (destinationType == typeof(InstanceDescriptor) && value is ListBoxEntry)
             {
                 ListBoxEntry ld = value as ListBoxEntry;
 
@@ -47,7 +47,7 @@ namespace Talbenor.Windows.Controls
                                                     new ArrayList(new object[] { ld.EntryName , ld.RelatedPanel }), true);
             }
 
-            return loInsDes;
+            return loInsDes ?? base.ConvertTo(context, culture, value, destinationType);
         }
     }
 }
