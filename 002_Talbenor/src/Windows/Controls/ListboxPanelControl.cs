@@ -121,8 +121,9 @@ namespace Talbenor.Windows.Controls
 
         private void mListBoxEntries_ListboxEntryRemoved(object sender, ListboxEntryEventArgs e)
         {
-            // Only the list item is removed; the entry's panel stays in Panel2.
+            // The list item is removed and the entry's panel is taken out of Panel2.
             listBox.Items.Remove(e.ListBoxEntry);
+            splitContainerParent.Panel2.Controls.Remove(e.ListBoxEntry.RelatedPanel);
         }
 
         /// <summary>
@@ -130,7 +131,9 @@ namespace Talbenor.Windows.Controls
         /// </summary>
         private void mListBoxEntries_ListboxEntryRemovedAt(int lnIndex)
         {
+            ListBoxEntry lbxEntry = (ListBoxEntry)listBox.Items[lnIndex];
             listBox.Items.RemoveAt(lnIndex);
+            splitContainerParent.Panel2.Controls.Remove(lbxEntry.RelatedPanel);
         }
 
         private void splitContainerParent_SplitterMoved(object sender, SplitterEventArgs e)
