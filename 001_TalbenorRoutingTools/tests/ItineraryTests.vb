@@ -2,7 +2,7 @@ Imports System.Globalization
 Imports AeroWizard
 
 ''' <summary>
-''' The Itinerary (jobs J12 and J13): a modeless wizard, driven here while the host's message loop
+''' The Itinerary: a modeless wizard, driven here while the host's message loop
 ''' runs, with stops added through the host's "Click on map".
 ''' </summary>
 Public Class ItineraryTests

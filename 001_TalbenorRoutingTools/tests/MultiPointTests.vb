@@ -2,7 +2,7 @@ Imports AeroWizard
 Imports Talbenor.SIS.GisLink.Library
 
 ''' <summary>
-''' Multi-Point Routing (J10 individual, J11 bulk) through the ribbon and the wizard. The roads
+''' Multi-Point Routing, individual and bulk, through the ribbon and the wizard. The roads
 ''' make a T: A and B on the cross bar, C at the top of the stem and D half way up it, so A-C
 ''' costs 2000 m, A-D 1500, B-C 1500 and B-D 1000. A link far off stands alone, with E on it.
 ''' </summary>

@@ -1,4 +1,4 @@
-// Tests of ListboxPanelControlDesigner's menu jobs (J18) on the design surface that
+// Tests of ListboxPanelControlDesigner's menu jobs on the design surface that
 // ListboxPanelExample hosts: the pointer is moved over an entry through the example's message
 // hand-over, then the menu item's handler runs and its dialogs are answered OK.
 using System;
