@@ -310,7 +310,7 @@ namespace Talbenor.Controls.Designers
 			ToolStripButton item = new ToolStripButton( lStrMenuItemName );
 			item.DisplayStyle = ToolStripItemDisplayStyle.Text;
 
-			item.Click += new EventHandler(lItemEventHandler.Invoke);
+			item.Click += lItemEventHandler;
             lContextMenu.Items.Add(item);
 			lContextMenu.Width = Math.Max(lContextMenu.Width, item.Width);
 		}
@@ -805,7 +805,6 @@ namespace Talbenor.Controls.Designers
 		protected override bool GetHitTest(Point point)
 		{
 			Point  lPtInClientCoords = Control.PointToClient(point);
-			ListboxPanelControl curControl = (ListboxPanelControl)this.Control;
 
 			// see if we hit a listbox subitem
 			if(GetIndexFromMouseLocation(lPtInClientCoords) >= 0)

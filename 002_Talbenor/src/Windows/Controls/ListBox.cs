@@ -63,9 +63,7 @@ namespace Talbenor.Windows.Controls
 
         protected internal int GetIndexFromMouseLocation(Point lPtMouseLocation)
         {
-            int MouseIndex = this.IndexFromPoint(lPtMouseLocation);
-
-            return MouseIndex;
+            return this.IndexFromPoint(lPtMouseLocation);
         }
 
         protected override void OnDrawItem(DrawItemEventArgs e)
