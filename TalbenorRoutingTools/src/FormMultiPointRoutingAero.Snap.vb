@@ -45,7 +45,7 @@ Partial Public Class FormMultiPointRoutingAero
             Return sisLib.sisGetListSize(_sis, listName)
         End If
     End Function
-    Private Sub FormMultPointRouting_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeEnd
+    Private Sub FormMultiPointRoutingAero_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeEnd
         Dim wid As Integer = Wizard1.DisplayRectangle.Width
         Dim lef As Integer = ListBoxFromAll.Left
         ' Each list takes 37% of the wizard width. For example, a width of 800 gives 296. The

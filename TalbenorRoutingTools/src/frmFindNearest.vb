@@ -28,7 +28,7 @@ Public Class frmFindNearest
         ' Runs on every close, including Cancel, so the formula cache setting is always restored.
         _sis.SetInt(2, 0, "_FormulaCache&", originalFormulaCaching)
     End Sub
-    Private Sub frmOverlays_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmFindNearest_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         SetValuesAndFilters(_sis, lblNoGoArea)
         cmdOK.Enabled = SetUpMeasurementOption(_sis, ComboBoxMeasurementOption, RoutingCommand.FindMyNearest)
 

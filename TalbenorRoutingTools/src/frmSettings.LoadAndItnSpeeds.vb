@@ -7,7 +7,7 @@ Partial Public Class frmSettings
 #End Region
 
 #Region "Set Up functions of form"
-    Private Sub frmRoadSpeeds_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmSettings_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Runs before any control is filled from the profile.
         SetValuesAndFilters(sis, Nothing)
 
@@ -295,7 +295,7 @@ Partial Public Class frmSettings
         SaveSpeed(sis, "ITN", "MinorRoad", txtMinorRoad.Text, GvITN.MinorRoadSpeed)
     End Sub
 
-    Private Sub txtUrbanFootpath_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFootpath.Leave
+    Private Sub txtFootpath_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFootpath.Leave
         SaveSpeed(sis, "ITN", "FootPath", txtFootpath.Text, GvITN.FootPathSpeed)
     End Sub
 
@@ -326,7 +326,7 @@ Partial Public Class frmSettings
         End If
     End Sub
 
-    Private Sub grpTimeDecimalMinutes_CheckedChanged(sender As Object, e As EventArgs) Handles rbTimeDecMin.CheckedChanged
+    Private Sub rbTimeDecMin_CheckedChanged(sender As Object, e As EventArgs) Handles rbTimeDecMin.CheckedChanged
         If rbTimeDecMin.Checked = True Then
             sis.SetProfileStr("RoutingTools::TimeFormat$", "DM")
             TimeOutputFormat = enumTimeOutputFormat.ToDecimalMinutes

@@ -284,7 +284,7 @@ Partial Public Class frmSettings
     Private Sub CheckBoxItnFerry_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBoxItnFerry.CheckedChanged
         txtFerry.Enabled = CheckBoxItnFerry.Checked
     End Sub
-    Private Sub CheckBoxItnUrbanFootpath_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBoxFootpath.CheckedChanged
+    Private Sub CheckBoxFootpath_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBoxFootpath.CheckedChanged
         txtFootpath.Enabled = CheckBoxFootpath.Checked
     End Sub
     Private Sub CheckBoxBridleway_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBoxBridleway.CheckedChanged
