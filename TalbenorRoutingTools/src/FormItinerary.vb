@@ -169,6 +169,7 @@ Public Class FormItinerary
         ' Reached when an exception left the takeover desktop undisposed.
         If Not IsNothing(_mmTemp) Then
             _mmTemp.Dispose()
+            _mmTemp = Nothing
         End If
 
         Me.WizardPage1.AllowNext = OkToGoWizPage1()
@@ -1047,6 +1048,9 @@ Public Class FormItinerary
             If Me.RadioButtonLocationsClick.Checked Then
                 sb.AppendFormat("{0},{1:0.00},{2:0.00},{3:0.00}", id, x, y, length)
             Else
+                If location IsNot Nothing AndAlso location.IndexOfAny(New Char() {","c, """"c}) >= 0 Then
+                    location = """" & location.Replace("""", """""") & """"
+                End If
                 sb.AppendFormat("{0},{1},{2:0.00},{3:0.00},{4:0.00}", id, location, x, y, length)
             End If
             ' The cost column is written only where outputCsvHeader names one.
@@ -1321,7 +1325,7 @@ Public Class FormItinerary
                 Dim locationsOverlay As Integer = mm.GetInt(EditIntValue.Overlay, overlayNo, "_nDataset&")
                 Dim idField As String = Nothing
                 ' Attributes ending in "$" are text, so a missing value gives ""; others give 0.
-                ' Only items whose value is not "" are added.
+                ' Only items that have the attribute and whose value is not "" are added.
                 If Me.ComboBoxLocationsAttribute.SelectedItem.ToString.EndsWith("$") Then
                     idField = String.Format("Iif(Exists('{0}'),{0},'')", Me.ComboBoxLocationsAttribute.SelectedItem)
                 Else
@@ -1336,7 +1340,7 @@ Public Class FormItinerary
                         ' selection order.
                         If mm.GetDataset = locationsOverlay Then
                             Dim idValue As String = mm.Evaluate(EditStrValue.Local, 0, idField)
-                            If Not idValue = "" Then
+                            If Not idValue = "" AndAlso Not CStr(mm.Evaluate(EditStrValue.Local, 0, String.Format("Iif(Exists('{0}'),'y','')", Me.ComboBoxLocationsAttribute.SelectedItem))) = "" Then
                                 Dim xPos As Double = mm.GetFlt(EditFltValue.Local, 0, "_ox#")
                                 Dim yPos As Double = mm.GetFlt(EditFltValue.Local, 0, "_oy#")
                                 addNewPoint(mm, xPos, yPos, "", idValue)
