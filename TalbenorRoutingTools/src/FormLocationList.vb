@@ -20,6 +20,7 @@ Public Class FormLocationList
 
     Private Sub FormLocationList_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.LabelTitle.Text = _sis.GetStr(5, _overlayNo, "_name$")
+        Dim cursorOpen As Boolean = False
 
         Try
             _sis.CreateListFromOverlay(_overlayNo, "itineraryLocations")
@@ -29,6 +30,7 @@ Public Class FormLocationList
                 ' The field order sets the split indices below: 0 is the property, 1 is x, 2 is y.
                 Dim selection As String = _propertyName & vbTab & "_ox#" & vbTab & "_oy#"
                 _sis.OpenListCursor("itineraryLocations", "itineraryLocations", selection)
+                cursorOpen = True
 
                 Dim skippedLocations As Integer = 0
                 For i As Integer = 0 To totalLocations - 1
@@ -46,6 +48,7 @@ Public Class FormLocationList
                     _sis.MoveCursor("itineraryLocations", 1)
                 Next
                 _sis.CloseCursor("itineraryLocations")
+                cursorOpen = False
                 EmptyList(_sis, "itineraryLocations")
                 If CheckedListBoxLocations.Items.Count = 0 Then
                     'No Valid Locations found!
@@ -63,6 +66,10 @@ Public Class FormLocationList
             TopMostMsgBox("Failed to get list of locations: " & ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error, gvMsgBoxTitle)
             ' After a failure only Cancel can close the dialog, since the control box is off.
             ButtonOk.Enabled = False
+            If cursorOpen Then
+                _sis.CloseCursor("itineraryLocations")
+                EmptyList(_sis, "itineraryLocations")
+            End If
         End Try
 
 
