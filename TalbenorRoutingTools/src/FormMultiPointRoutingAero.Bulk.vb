@@ -488,8 +488,8 @@ continue1:
                 sisLib.sisRedrawOn(_sis)
 
                 ' The shared file is closed only after the whole loop, so every origin's rows end
-                ' up in it.
-                If writeToOneFile And Not IsNothing(sw) Then
+                ' up in it. A per-origin file left open by an early Exit For is closed here too.
+                If Not IsNothing(sw) Then
                     sw.Close()
                 End If
                 If createResultsLines Then
