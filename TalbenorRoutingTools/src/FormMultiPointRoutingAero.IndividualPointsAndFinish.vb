@@ -330,14 +330,16 @@ Partial Public Class FormMultiPointRoutingAero
             If GetDouble(X, Xproperty) = False Then
                 Me.Cursor = Cursors.Default
                 MsgBox(Xproperty & " does not contain a valid X value", MsgBoxStyle.Critical, gvMsgBoxTitle)
-                Exit Sub
+                LocationSelection = False
+                Exit For
             End If
 
             Y = 0
             If GetDouble(Y, Yproperty) = False Then
                 Me.Cursor = Cursors.Default
                 MsgBox(Yproperty & " does not contain a valid Y value", MsgBoxStyle.Critical, gvMsgBoxTitle)
-                Exit Sub
+                LocationSelection = False
+                Exit For
             End If
 
             If _snapInSis Then
