@@ -21,6 +21,7 @@ Partial Public Class FormMultiPointRoutingAero
         Dim ClosestList As New ArrayList
         Dim AddExcelTimeWhereDurationExists As Boolean = False
         Dim BadFileNames As New List(Of String)
+        Dim UsedFileNames As New List(Of String)
         ' A ClosestN of zero or less means every destination is considered, not just the nearest
         ' ones.
         Dim doClosest As Boolean = ClosestN > 0
@@ -95,15 +96,19 @@ Partial Public Class FormMultiPointRoutingAero
             If OutputManyFiles Then
                 Dim Prefix As String = fl.ID
                 ' Start points with the same ID, or IDs that sanitise to the same text, share one
-                ' path. File.CreateText truncates an existing file, so only the last such start
+                ' path. A path already written in this run is appended to, so every such start
                 ' point's rows remain.
                 Dim fileName As String = FolderName & "\" & SanitiseFileSuffix(Prefix) & ".csv"
+                Dim AppendToFile As Boolean = UsedFileNames.Contains(fileName.ToUpperInvariant())
                 Try
-                    sw = File.CreateText(fileName)
-                    If _snapInSis Then
-                        sw.WriteLine("From,To," & unit & ",Snapped_From_X,Snapped_From_Y,Snapped_To_X,Snapped_To_Y")
-                    Else
-                        sw.WriteLine("From,To," & unit & ",From_X,From_Y,To_X,To_Y")
+                    sw = If(AppendToFile, File.AppendText(fileName), File.CreateText(fileName))
+                    If Not AppendToFile Then
+                        UsedFileNames.Add(fileName.ToUpperInvariant())
+                        If _snapInSis Then
+                            sw.WriteLine("From,To," & unit & ",Snapped_From_X,Snapped_From_Y,Snapped_To_X,Snapped_To_Y")
+                        Else
+                            sw.WriteLine("From,To," & unit & ",From_X,From_Y,To_X,To_Y")
+                        End If
                     End If
                 Catch ex As Exception
                     ' Unlike the single-file failure above, redraw is already off and the progress
@@ -205,7 +210,7 @@ Partial Public Class FormMultiPointRoutingAero
                             End If
 
                             If _sphericalCoordinates Then
-                                sw.WriteLine(String.Format("{0:0.00000}, {1:0.00000}, {2:0.00000}, {3:0.00000}, ", fl.X, fl.Y, tl.X, tl.Y))
+                                sw.WriteLine(String.Format("{0:0.00000}, {1:0.00000}, {2:0.00000}, {3:0.00000}", fl.X, fl.Y, tl.X, tl.Y))
                             Else
                                 sw.WriteLine(Format(fl.X, "fixed") & "," & Format(fl.Y, "fixed") & ", " & Format(tl.X, "fixed") & "," & Format(tl.Y, "fixed"))
                             End If
@@ -463,10 +468,6 @@ Partial Public Class FormMultiPointRoutingAero
         Not RadioButtonMultiFromList.Checked And _
         Not RadioButtonMultiFromViewExtent.Checked Then mOKtoGo = False
 
-        If RadioButtonMultiToRadius.Checked Then
-            Dim d As Double = 0
-            If Not isPositiveNumber(TextBoxMultiToRadius.Text, d) Then mOKtoGo = False
-        End If
         WizardPageMultiSelectFromOverlay.AllowNext = mOKtoGo
     End Sub
 #End Region

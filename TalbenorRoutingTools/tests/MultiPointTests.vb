@@ -319,6 +319,10 @@ Public Class MultiPointTests
                         C(Of RadioButton)(f, "RadioButtonMultiToRadius").Checked = True
                         C(Of TextBox)(f, "TextBoxMultiToRadius").Text = "x"
                         Assert.False(wizard.NextButton.Enabled)
+                        ' The bad destination radius holds back only its own page.
+                        wizard.BackButton.PerformClick()
+                        Assert.True(wizard.NextButton.Enabled)
+                        NextPage(f)
                         C(Of TextBox)(f, "TextBoxMultiToRadius").Text = "2"
                         NextPage(f)
                         Output(f, badFile, False) : Limits(f, "x", "")
