@@ -135,7 +135,7 @@ Partial Public Class FormMultiPointRoutingAero
             Next
             _sis.EmptyList("FoundItems")
 
-            If posX > 0 Then
+            If dist < 99999999 Then
                 rtnVal = String.Format("{0},{1},0.0", posX, posY)
             End If
         End If

@@ -158,6 +158,20 @@ Public Class MultiPointTests
     End Sub
 
     <Fact>
+    Public Sub IndividualSnapsPointsWestOfTheGridOrigin()
+        PluginHost.Run(
+            Sub()
+                Dim host As New PluginHost("roads", Collection(Link({-2000, 0, -1000, 0})), "from", Collection(Point(-2000, 0, "Name$", "A")), "to", Collection(Point(-1000, 0, "Name$", "C")))
+                Dim csv = Path.Combine(host.Folder, "out.csv")
+                Individual(host, "Shortest Distance using SIS", Sub(f)
+                                                                    Output(f, csv, False)
+                                                                    NextPage(f)
+                                                                End Sub)
+                Assert.Equal({"A,C"}, Pairs(csv))
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub BulkRoutesEachOriginToCsvSortedAndOverlay()
         PluginHost.Run(
             Sub()
