@@ -218,7 +218,7 @@ Public Class FormSnapCheck
                         For i As Integer = 0 To nFound - 1
                             _sis.OpenList("FoundItems", i)
                             Try
-                                Dim sClosestPt As String = _sis.GetClosestPt(nX, nY, nSnapRadius)
+                                Dim sClosestPt As String = _sis.GetClosestPt(nX, nY, nRadius)
                                 If Not String.IsNullOrWhiteSpace(sClosestPt) Then
                                     Dim nPtX As Double = 0
                                     Dim nPtY As Double = 0
@@ -236,7 +236,7 @@ Public Class FormSnapCheck
                                 ' no close point
                             End Try
                             Try
-                                Dim sClosestVertex As String = _sis.GetClosestVertex(nX, nY, nSnapRadius)
+                                Dim sClosestVertex As String = _sis.GetClosestVertex(nX, nY, nRadius)
 
                                 If Not String.IsNullOrWhiteSpace(sClosestVertex) Then
                                     Dim nPtX As Double = 0
@@ -259,7 +259,7 @@ Public Class FormSnapCheck
                         ' closest point. An empty result therefore still ends the search.
                         bFound = True ' get out once have gathered points
                         _sis.EmptyList("FoundItems")
-                        If nClosestPtX > 0 Then
+                        If nClosestPtDistance < 99999999 Then
                             ' Create point at nClosestPtX
                             _sis.CreatePoint(nClosestPtX, nClosestPtY, 0.0, "Cross Simple", 0, 1)
                             _sis.SetStr(0, 0, "_pen$", "Blue")
@@ -268,7 +268,7 @@ Public Class FormSnapCheck
                             _sis.SetFlt(0, 0, "Distance#", nClosestPtDistance)
                             _sis.UpdateItem()
                         End If
-                        If nClosestVtxX > 0 Then
+                        If nClosestVtxDistance < 99999999 Then
                             ' Create point at nClosestVtxX
                             _sis.CreatePoint(nClosestVtxX, nClosestVtxY, 0.0, "Cross Simple", 0, 1)
                             _sis.SetStr(0, 0, "_pen$", "Blue")
@@ -280,6 +280,7 @@ Public Class FormSnapCheck
                     End If
 
                     nCount += 1
+                    If nSnapRadius <= 0 Then Exit Do
                 Loop
             End If
 

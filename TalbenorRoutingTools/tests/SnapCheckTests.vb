@@ -32,6 +32,17 @@ Public Class SnapCheckTests
                 Dim marks = snaps.Skip(2).Select(Function(i) CStr(i.Properties("Snap$")) & " " & i.Geometry.Coordinate.X & "," & i.Geometry.Coordinate.Y)
                 Assert.Equal({"L 1050,1000", "V 1000,1000", "LPV 1050,1000", "M 1060,1000", "ClosestPoint 1050,1000", "ClosestVertex 1000,1000"}, marks)
                 Assert.Equal(5, CDbl(snaps(2).Properties("Distance#")), 6)
+
+                ' Nothing lies within the first ring of 10 m: the third ring reaches the link, and its closest point is marked.
+                host.Position(1050, 1025)
+                host.OnForm(Of FormSnapCheck)(
+                    Sub(f)
+                        PluginHost.Ctl(Of TextBox)(f, "TextBoxSnapRadius").Text = "10"
+                        PluginHost.Ctl(Of Button)(f, "ButtonOk").PerformClick()
+                    End Sub)
+                SnapCheck(host)
+                Dim closest = host.App.Map.Overlays.Last().Dataset.Items.Skip(2).Where(Function(i) CStr(i.Properties("Snap$")).StartsWith("Closest"))
+                Assert.Equal({"ClosestPoint 1050,1000"}, closest.Select(Function(i) CStr(i.Properties("Snap$")) & " " & i.Geometry.Coordinate.X & "," & i.Geometry.Coordinate.Y))
             End Sub)
     End Sub
 End Class
