@@ -901,9 +901,9 @@ Public Class SpeedHighways
         sb.Append(" END ) * ( 60 / 1609.344)")
 
         ' LoopCount is the number of entries in the active flag list, not the number of WHEN lines
-        ' written. When the list is empty, the user is warned and an empty string is returned, so
+        ' written. When no WHEN line is written, the user is warned and an empty string is returned, so
         ' callers must treat "" as "no expression".
-        If LoopCount > 0 Then
+        If LoopCount > 0 AndAlso sb.ToString().Contains(" WHEN ") Then
             expression = sb.ToString()
         Else
             Dim msg As New TopMostMessageBox("No routing categories selected", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, "Routing Expression")
