@@ -709,11 +709,11 @@ Public Class SpeedOpenRoads
         ' at 60 mph gives 16093.44 / 60 * 60 / 1609.344 = 10 minutes.
         sb.Append(" END ) * ( 60 / 1609.344)")
 
-        ' This counts the stored flag names, not the WHEN clauses appended above. Flag names the
-        ' blocks do not recognise still count, so a non-zero count does not guarantee a WHEN
-        ' clause. On zero the user sees a warning and the caller gets an empty string back, not an
+        ' This checks the stored flag count and that at least one WHEN clause was appended above.
+        ' Flag names the blocks do not recognise, such as an empty name, add no WHEN clause. With
+        ' no clause the user sees a warning and the caller gets an empty string back, not an
         ' expression.
-        If _categoryCount > 0 Then
+        If _categoryCount > 0 AndAlso sb.ToString().Contains(" WHEN ") Then
             expr = sb.ToString
         Else
             Dim tm As TopMostMessageBox = New TopMostMessageBox("No routing categories selected", MessageBoxButtons.OK, MessageBoxIcon.Warning, "Routing Expression")
