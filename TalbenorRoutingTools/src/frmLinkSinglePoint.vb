@@ -165,6 +165,7 @@ Public Class frmLinkSinglePoint
             frm = New frmSelectItemFromAttributeList(_sis, FromOverlay)
             frm.StartPosition = FormStartPosition.CenterScreen
             SelectedFromItemId = frm.ShowDialog
+            frm.Dispose()
             frm = Nothing
         End If
     End Sub
@@ -309,7 +310,7 @@ Public Class frmLinkSinglePoint
         ProgForm.Show()
 
         ProgForm.prgBar.Minimum = 1
-        ProgForm.prgBar.Maximum = ProgBarLen
+        ProgForm.prgBar.Maximum = Math.Max(1, ProgBarLen)
         ProgForm.prgBar.Value = 1
 
         Application.DoEvents()
@@ -454,6 +455,7 @@ Public Class frmLinkSinglePoint
                                         CreateStraightLineRoute(fromx, fromy, tox, toy)
                                         AddAttributesToCurrentItem(True)
                                         AddAttributesToCurrentItem(False)
+                                        _sis.UpdateItem()
                                     End Try
                                 End If
 
