@@ -137,6 +137,7 @@ Public Class frmOverlays
         If frmSel.DialogResult = System.Windows.Forms.DialogResult.OK Then
             globals.gsColRdName = globals.gsColumn
         End If
+        frmSel.Dispose()
 
         Application.DoEvents()
 
@@ -150,6 +151,7 @@ Public Class frmOverlays
         If frmSel.DialogResult = System.Windows.Forms.DialogResult.OK Then
             globals.gsColRdNumb = globals.gsColumn
         End If
+        frmSel.Dispose()
 
     End Sub
 
@@ -161,6 +163,7 @@ Public Class frmOverlays
         frmSel.ShowDialog()
 
         res = frmSel.DialogResult
+        frmSel.Dispose()
 
     End Sub
 
