@@ -127,6 +127,9 @@ Public Class frmSelectItemFromAttributeList
 
         Dim bContinue As Boolean = True
         Dim iCounter As Integer = 0
+        If sis.GetListSize("PointItems") = 0 Then
+            Return
+        End If
         Do
 
             Dim lvi As ListViewItem
