@@ -60,7 +60,7 @@ Partial Public Class frmSettings
         Dim osrmDb As String = sis.GetProfileStr("RoutingTools::Osrm::Database$", "")
         If osrmDb <> "" Then
             For i = 1 To cb.Items.Count - 1
-                If ((cb.Items(i).ToString & ".osrm").ToLower() = osrmDb.ToLower()) Or (osrmDataDir & cb.Items(i).ToString).ToLower() = osrmDb.ToLower() Then
+                If ((cb.Items(i).ToString & ".osrm").ToLower() = osrmDb.ToLower()) Or (osrmDataDir & "\" & cb.Items(i).ToString & ".osrm").ToLower() = osrmDb.ToLower() Then
                     index = i
                     Exit For
                 End If
@@ -107,7 +107,9 @@ Partial Public Class frmSettings
         If dbDialog.ShowDialog = DialogResult.OK Then
             Dim matchFound As Boolean = False
             Dim comboItem As String
+            Dim itemIndex As Integer = -1
             For Each comboItem In ComboBoxOSRMdatabase.Items
+                itemIndex += 1
                 ' Bare names are expanded to full data-folder paths, so a browsed file that is
                 ' already listed is matched case-insensitively and not added twice.
                 If Not comboItem.Contains("\") Then
@@ -115,6 +117,7 @@ Partial Public Class frmSettings
                 End If
                 If comboItem.ToUpper() = dbDialog.FileName.ToUpper Then
                     matchFound = True
+                    ComboBoxOSRMdatabase.SelectedIndex = itemIndex
                     Exit For
                 End If
             Next
