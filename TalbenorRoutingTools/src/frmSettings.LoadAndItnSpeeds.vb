@@ -216,6 +216,7 @@ Partial Public Class frmSettings
         If rbRouteTemplateDefault.Checked AndAlso
            Not PrintTemplateAvailable(sis, "A4 RouteMap") Then
             rbRouteTemplateDefault.Checked = False
+            rbRouteTemplateOther.Checked = True
             rbRouteTemplateDefault.Enabled = False
         End If
 
