@@ -339,6 +339,7 @@ Public Class loader
                             d.Dispose()
                         Else
                             TopMostMsgBox("Route not found", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, gvMsgBoxTitle)
+                            d.Dispose()
                         End If
                     End If
                 End If
@@ -381,6 +382,8 @@ Public Class loader
                     newChildForm.txtDirections.Select(0, 0)
                     'show the new child form 
                     newChildForm.ShowDialog()
+                    d.Dispose()
+                Else
                     d.Dispose()
                 End If
             End If
