@@ -86,6 +86,7 @@ Partial Public Class FormMultiPointRoutingAero
                 Dim folderPath As String = ""
                 Dim writeToOneFile As Boolean = chkOneFile.Checked
                 Dim writeToOneFilePerFromPoint As Boolean = chkMultipleFiles.Checked
+                Dim usedFilePaths As New List(Of String)
 
                 If writeToOneFile Then
                     Try
@@ -157,14 +158,18 @@ Partial Public Class FormMultiPointRoutingAero
                     ' create output file for the results from this FROM item, if required
                     If writeToOneFilePerFromPoint Then
                         Dim fileName As String = originName
-                        ' File.CreateText overwrites an existing file. Two origins whose names
-                        ' sanitise to the same text therefore share one path, and the later one
-                        ' replaces the earlier results.
+                        ' Two origins whose names sanitise to the same text share one path. A
+                        ' path already written in this run is appended to, so every origin's
+                        ' results remain.
                         Dim filePath As String = folderPath + "\" + SanitiseFileSuffix(fileName) + ".csv"
+                        Dim appendToFile As Boolean = usedFilePaths.Contains(filePath.ToUpperInvariant())
 
                         Try
-                            sw = File.CreateText(filePath)
-                            sw.WriteLine("From, To, " + costColumnName + ", X, Y")
+                            sw = If(appendToFile, File.AppendText(filePath), File.CreateText(filePath))
+                            If Not appendToFile Then
+                                usedFilePaths.Add(filePath.ToUpperInvariant())
+                                sw.WriteLine("From, To, " + costColumnName + ", X, Y")
+                            End If
                         Catch ex As Exception
                             Me.Cursor = Cursors.Default
                             MsgBox("Unable to create file " + filePath + vbCr + ex.Message, MsgBoxStyle.Exclamation, gvMsgBoxTitle)
