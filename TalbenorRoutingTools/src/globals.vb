@@ -1882,7 +1882,7 @@ Module globals
                     End Try
                 Next
                 mapEdit.EmptyList("FoundItems")
-                If bestX > 0 Then
+                If bestDistance < 99999999 Then
                     xOut = bestX
                     yOut = bestY
                     zOut = bestZ
