@@ -18,11 +18,11 @@ Public Class frmOverlays
 
         Select Case CommandAction
 
-            Case 1
+            Case MAKE_LINKS_AUTOMATIC
                 Me.Text = "Make Links Automatic"
-            Case 2, 4
+            Case BROWSE_FOR_SCHEMA_COLUMN, BROWSE_FOR_SCHEMA_COLUMN_AND_VALUES
                 Me.Text = "Select the overlay containing the network"
-            Case 3
+            Case BROWSE_FOR_ROAD_ATTRIBUTES
                 Me.Text = "Select the overlay containing the network"
             Case Else
                 ' The form still opens with an invalid mode; OK then refuses it.
@@ -57,7 +57,7 @@ Public Class frmOverlays
         Dim ovno As Integer = cbOverlay.SelectedIndex
 
         Select Case CommandAction
-            Case 1 'Make links automatic
+            Case MAKE_LINKS_AUTOMATIC
                 ' The status is saved before OverlayEditable overwrites it and is written back
                 ' after the scan, so the overlay keeps its earlier state.
                 Dim nOvStatus As Integer = sis.GetInt(5, ovno, "_status&")
@@ -96,15 +96,15 @@ Public Class frmOverlays
                 sis.SetInt(5, ovno, "_status&", nOvStatus)
                 Me.Cursor = Cursors.Default
 
-            Case 2 'Physical Attributes
+            Case BROWSE_FOR_SCHEMA_COLUMN 'Physical Attributes
 
                 SelectSchemaColumn(ovno, False)
 
-            Case 3 'Road attributes
+            Case BROWSE_FOR_ROAD_ATTRIBUTES
 
                 SelectRoadAttributes(ovno)
 
-            Case 4 'Field Spec Values
+            Case BROWSE_FOR_SCHEMA_COLUMN_AND_VALUES 'Field Spec Values
 
                 SelectSchemaColumn(ovno, True)
 

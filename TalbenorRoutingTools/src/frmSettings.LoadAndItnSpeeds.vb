@@ -214,7 +214,7 @@ Partial Public Class frmSettings
 
         ' The default option is disabled when the "A4 RouteMap" template is not available.
         If rbRouteTemplateDefault.Checked AndAlso
-           Not PrintTemplateAvailable(sis, "A4 RouteMap") Then
+           Not PrintTemplateAvailable(sis, DefaultRouteMapTemplate) Then
             rbRouteTemplateDefault.Checked = False
             rbRouteTemplateOther.Checked = True
             rbRouteTemplateDefault.Enabled = False

@@ -14,7 +14,7 @@ Partial Public Class frmSettings
 
     Private Sub cmdAuto_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAuto.Click
         'Allow user to create an overlay definition
-        Dim f As New frmOverlays(sis, 1)
+        Dim f As New frmOverlays(sis, MAKE_LINKS_AUTOMATIC)
         f.StartPosition = FormStartPosition.CenterScreen
         f.ShowDialog()
     End Sub
@@ -140,11 +140,11 @@ Partial Public Class frmSettings
     Private Sub cmdBrowseSchema_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdBrowseSchema.Click
         'Display frmOverlays to allow user to select speed column and set header (if rbClass is selected)
         Dim nListType As Integer
-        nListType = 2
+        nListType = BROWSE_FOR_SCHEMA_COLUMN
         ' The class option asks frmOverlays for a different list, which returns attribute values
         ' as well as the column.
         If rbClass.Checked Then
-            nListType = 4
+            nListType = BROWSE_FOR_SCHEMA_COLUMN_AND_VALUES
         End If
         ' The globals are cleared first so that a cancelled dialog leaves the current property and
         ' table unchanged.
@@ -587,7 +587,7 @@ Partial Public Class frmSettings
     Private Sub cmdBrowseAttributes_Click(sender As Object, e As EventArgs) Handles cmdBrowseAttributes.Click
         'Display frmOverlays to allow user to select road name columns
         gsColumn = ""
-        Dim f As New frmOverlays(sis, 3)
+        Dim f As New frmOverlays(sis, BROWSE_FOR_ROAD_ATTRIBUTES)
         f.StartPosition = FormStartPosition.CenterScreen
         f.ShowDialog()
         ' Both boxes are overwritten from the globals after the dialog closes, whether or not a
