@@ -157,12 +157,9 @@ Public Class frmOverlays
 
     Private Sub SelectSchemaColumn(ByVal OverlayNo As Integer, ByVal getValues As Boolean)
         Dim frmSel As New frmSelectSchemaColumn(sis, OverlayNo, getValues, "")
-        Dim res As DialogResult
 
         frmSel.StartPosition = FormStartPosition.CenterScreen
         frmSel.ShowDialog()
-
-        res = frmSel.DialogResult
         frmSel.Dispose()
 
     End Sub
