@@ -333,14 +333,12 @@ Public Class loader
                             newChildForm.txtDirections.Select(0, 0)
                             'show the new child form 
                             newChildForm.ShowDialog()
-
-                            ' The taken-over desktop is disposed only after the directions dialog
-                            ' closes, because the dialog is built on it.
-                            d.Dispose()
                         Else
                             TopMostMsgBox("Route not found", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, gvMsgBoxTitle)
-                            d.Dispose()
                         End If
+                        ' The taken-over desktop is disposed only after the directions dialog
+                        ' closes, because the dialog is built on it.
+                        d.Dispose()
                     End If
                 End If
             Else
@@ -382,10 +380,8 @@ Public Class loader
                     newChildForm.txtDirections.Select(0, 0)
                     'show the new child form 
                     newChildForm.ShowDialog()
-                    d.Dispose()
-                Else
-                    d.Dispose()
                 End If
+                d.Dispose()
             End If
         End If
     End Sub
