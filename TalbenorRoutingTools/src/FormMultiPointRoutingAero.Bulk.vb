@@ -86,7 +86,7 @@ Partial Public Class FormMultiPointRoutingAero
                 Dim folderPath As String = ""
                 Dim writeToOneFile As Boolean = chkOneFile.Checked
                 Dim writeToOneFilePerFromPoint As Boolean = chkMultipleFiles.Checked
-                Dim usedFilePaths As New List(Of String)
+                Dim usedFilePaths As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
 
                 If writeToOneFile Then
                     Try
@@ -162,12 +162,11 @@ Partial Public Class FormMultiPointRoutingAero
                         ' path already written in this run is appended to, so every origin's
                         ' results remain.
                         Dim filePath As String = folderPath + "\" + SanitiseFileSuffix(fileName) + ".csv"
-                        Dim appendToFile As Boolean = usedFilePaths.Contains(filePath.ToUpperInvariant())
+                        Dim appendToFile As Boolean = Not usedFilePaths.Add(filePath)
 
                         Try
                             sw = If(appendToFile, File.AppendText(filePath), File.CreateText(filePath))
                             If Not appendToFile Then
-                                usedFilePaths.Add(filePath.ToUpperInvariant())
                                 sw.WriteLine("From, To, " + costColumnName + ", X, Y")
                             End If
                         Catch ex As Exception

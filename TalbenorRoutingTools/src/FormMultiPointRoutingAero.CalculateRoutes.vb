@@ -21,7 +21,7 @@ Partial Public Class FormMultiPointRoutingAero
         Dim ClosestList As New ArrayList
         Dim AddExcelTimeWhereDurationExists As Boolean = False
         Dim BadFileNames As New List(Of String)
-        Dim UsedFileNames As New List(Of String)
+        Dim UsedFileNames As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
         ' A ClosestN of zero or less means every destination is considered, not just the nearest
         ' ones.
         Dim doClosest As Boolean = ClosestN > 0
@@ -99,11 +99,10 @@ Partial Public Class FormMultiPointRoutingAero
                 ' path. A path already written in this run is appended to, so every such start
                 ' point's rows remain.
                 Dim fileName As String = FolderName & "\" & SanitiseFileSuffix(Prefix) & ".csv"
-                Dim AppendToFile As Boolean = UsedFileNames.Contains(fileName.ToUpperInvariant())
+                Dim AppendToFile As Boolean = Not UsedFileNames.Add(fileName)
                 Try
                     sw = If(AppendToFile, File.AppendText(fileName), File.CreateText(fileName))
                     If Not AppendToFile Then
-                        UsedFileNames.Add(fileName.ToUpperInvariant())
                         If _snapInSis Then
                             sw.WriteLine("From,To," & unit & ",Snapped_From_X,Snapped_From_Y,Snapped_To_X,Snapped_To_Y")
                         Else
