@@ -1340,7 +1340,7 @@ Public Class FormItinerary
                         ' selection order.
                         If mm.GetDataset = locationsOverlay Then
                             Dim idValue As String = mm.Evaluate(EditStrValue.Local, 0, idField)
-                            If Not idValue = "" AndAlso Not CStr(mm.Evaluate(EditStrValue.Local, 0, String.Format("Iif(Exists('{0}'),'y','')", Me.ComboBoxLocationsAttribute.SelectedItem))) = "" Then
+                            If Not idValue = "" AndAlso CInt(mm.Evaluate(EditStrValue.Local, 0, String.Format("Exists('{0}')", Me.ComboBoxLocationsAttribute.SelectedItem))) = -1 Then
                                 Dim xPos As Double = mm.GetFlt(EditFltValue.Local, 0, "_ox#")
                                 Dim yPos As Double = mm.GetFlt(EditFltValue.Local, 0, "_oy#")
                                 addNewPoint(mm, xPos, yPos, "", idValue)
