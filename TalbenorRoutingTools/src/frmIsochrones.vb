@@ -268,9 +268,9 @@ Public Class frmIsochrones
 
                 Dim thisLimit As Double = 0
                 ' Values have already passed validation, so anything not in mm:ss form is numeric
-                ' and Val reads it.
+                ' and CDbl reads it as the check did.
                 If Not System.Text.RegularExpressions.Regex.IsMatch(aVals(k), "^\d+:[0-5]\d$") Then
-                    thisLimit = Val(aVals(k))
+                    thisLimit = CDbl(aVals(k))
                 Else
                     ' convert mm:ss into decimal minutes
                     Dim thisMatch As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(aVals(k), "^(?<minutes>\d+):(?<seconds>[0-5]\d)$")
@@ -284,7 +284,7 @@ Public Class frmIsochrones
                 End If
 
                 Try
-                    _sis.CreateIsoRoute(ox, oy, 0, adjustedRadius(_sis, adjustedRadius(_sis, snapRadius)), thisLimit, RoutingExpression, "TopologyFilter", gvNoGoLocusName)
+                    _sis.CreateIsoRoute(ox, oy, 0, adjustedRadius(_sis, snapRadius), thisLimit, RoutingExpression, "TopologyFilter", gvNoGoLocusName)
                     ' With no buffer, the item from CreateIsoRoute is attributed and kept as the
                     ' output, and its list is only emptied.
                     If buffZero Then 'a point
@@ -1116,7 +1116,7 @@ Public Class frmIsochrones
                     For Each attribute As String In cleanAttrList
                         Dim properVal As String = attribute
                         If usename.EndsWith("$") Then
-                            properVal = "'" & attribute & "'"
+                            properVal = "'" & attribute.Replace("'", "''") & "'"
                         End If
 
                         _sis.CreatePropertyFilter("IsoFilter", String.Format("{0}={1} AND IsochroneLimit$='{2}'", usename, properVal, Limits(i)))
@@ -1133,7 +1133,7 @@ Public Class frmIsochrones
                 For Each attribute As String In cleanAttrList
                     Dim properVal As String = attribute
                     If usename.EndsWith("$") Then
-                        properVal = "'" & attribute & "'"
+                        properVal = "'" & attribute.Replace("'", "''") & "'"
                     End If
 
                     _sis.CreatePropertyFilter("IsoFilter", String.Format("{0}={1}", usename, properVal))

@@ -6,12 +6,14 @@ Public Class IsochroneTests
     Private ReadOnly Road As String = Collection(Link({0, 0, 1000, 0}), Link({1000, 0, 2000, 0}), Link({2000, 0, 3000, 0}), Link({3000, 0, 4000, 0}))
     Private ReadOnly Block As String = Collection(Link({0, 0, 1000, 0}), Link({1000, 0, 1000, 1000}), Link({1000, 1000, 0, 1000}), Link({0, 1000, 0, 0}))
 
-    ''' <summary>Selects the points, fills in the form as given and presses OK.</summary>
+    ''' <summary>Selects the points, fills in the form as given and presses OK; an error the run throws closes the form and is thrown.</summary>
     Private Shared Sub Run(host As PluginHost, limits As String, Optional fillResolution As String = Nothing, Optional concentric As Boolean = False,
-                           Optional intersect As Boolean = False, Optional output As Integer = 0, Optional buffer As String = Nothing)
+                           Optional intersect As Boolean = False, Optional output As Integer = 0, Optional buffer As String = Nothing, Optional identifier As String = Nothing)
         host.App.Map.Selection.AddRange(host.Items("points"))
+        Dim failure As Exception = Nothing
         host.OnForm(Of frmIsochrones)(
             Sub(f)
+                If identifier IsNot Nothing Then PluginHost.Ctl(Of ComboBox)(f, "cbAttributeList").SelectedItem = identifier
                 PluginHost.Ctl(Of TextBox)(f, "txtTimes").Text = limits
                 PluginHost.Ctl(Of TextBox)(f, "txtSnapRadius").Text = "10"
                 If buffer IsNot Nothing Then PluginHost.Ctl(Of TextBox)(f, "txtBuffer").Text = buffer
@@ -22,9 +24,15 @@ Public Class IsochroneTests
                 PluginHost.Ctl(Of CheckBox)(f, "chkConcentric").Checked = concentric
                 PluginHost.Ctl(Of CheckBox)(f, "chkCreateIntersect").Checked = intersect
                 PluginHost.Ctl(Of ComboBox)(f, "ComboBoxOutput").SelectedIndex = output
-                PluginHost.Ctl(Of Button)(f, "cmdOK").PerformClick()
+                Try
+                    PluginHost.Ctl(Of Button)(f, "cmdOK").PerformClick()
+                Catch ex As Exception
+                    failure = ex
+                    f.Close()
+                End Try
             End Sub)
         host.Click("Create Isochrones")
+        If failure IsNot Nothing Then Throw failure
     End Sub
 
     Private Shared Function Area(items As List(Of MapItem), point As Integer, limit As String) As MapItem
@@ -127,6 +135,12 @@ Public Class IsochroneTests
                 Dim reached = host.App.Map.Overlays.SelectMany(Function(o) o.Dataset.Items).Single(Function(i) i.Properties.ContainsKey("IsochroneLimit$")).Geometry
                 Assert.Equal(2000, reached.Length, 6)
                 Assert.Equal(New Envelope(500, 2500, 0, 0), reached.EnvelopeInternal)
+
+                ' A limit typed with the user's decimal comma is read as the check reads it.
+                Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+                host = New PluginHost("roads", Road, "points", Collection(Point(1500, 0)))
+                Run(host, "0,5", buffer:="0")
+                Assert.Equal(1000, host.App.Map.Overlays.SelectMany(Function(o) o.Dataset.Items).Single(Function(i) i.Properties.ContainsKey("IsochroneLimit$")).Geometry.Length, 6)
             End Sub)
     End Sub
 
@@ -139,6 +153,11 @@ Public Class IsochroneTests
                 Assert.Equal({"roads", "points", "Isochrone: point id:1 limit:1", "Isochrone: point id:2 limit:1", "Isochrones: Intersection"},
                              host.App.Map.Overlays.Select(Function(o) o.Name))
                 Assert.Equal("Intersection", host.Items("Isochrones: Intersection").Single().Properties("Type$"))
+
+                ' An identifier with an apostrophe still picks out its point's isochrone.
+                host = New PluginHost("roads", Block, "points", Collection(Point(0, 0, "Name$", "St John's")))
+                Run(host, "1", output:=1, identifier:="Name$")
+                Assert.Single(host.Items("Isochrone: point id:St John's limit:1"))
             End Sub)
     End Sub
 
