@@ -441,7 +441,7 @@ Module globals
         ' The final leg always runs to the full line length. No node test is needed because the
         ' route end closes it.
         structRouteLeg.AngleFirst = AngleFirst
-        structRouteLeg.AngleLast = AngleOut
+        structRouteLeg.AngleLast = AngleLast
         structRouteLeg.CumulativeDistance = TotalLength
         structRouteLeg.RoadNature = PrevNature
         structRouteLeg.RoadName = PrevStreet
@@ -670,7 +670,7 @@ Module globals
         Dim InstructionText As String = ""
 
         'Output a description of the turn and the road to follow at a junction
-        ' OutwardAngle is the angle between the junction and the LAST vertex of the leg to follow
+        ' OutwardAngle is the angle from the junction to the next vertex of the leg to follow
         if RoadNature = "Roundabout" or RoadNature = "Slip Road" then
             ' Roundabout and slip road legs get a fixed phrase with no road name and no turn
             ' direction.

@@ -80,6 +80,10 @@ Public Class DirectionsTests
                              "6" & vbTab & "Turn right on to Sixth Street for 0.19 miles" & vbCrLf &
                              vbCrLf & vbTab & "Total distance: 1.66 miles",
                              Directions(host, "Shortest Distance using SIS", 900, 0, 1200, -800))
+
+                ' The only leg bends north at a node after it starts: it still sets off East.
+                host = New PluginHost("roads", Collection(Link({0, 0, 1000, 0}, "RoadName$", "Bend Road"), Link({1000, 0, 1000, 1000}, "RoadName$", "Bend Road"), Node(1000, 0)))
+                Assert.StartsWith("1" & vbTab & "Travel East along Bend Road for 1.80 Km", Directions(host, "Shortest Distance using SIS", 100, 0, 1000, 900))
             End Sub)
     End Sub
 
