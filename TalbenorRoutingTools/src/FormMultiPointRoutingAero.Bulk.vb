@@ -378,14 +378,14 @@ Partial Public Class FormMultiPointRoutingAero
                             ' delete all results lines from FromPoint to any end point that isn't in the shortest n endpoints
                             Dim borderSQL As New StringBuilder()
 
-                            borderSQL.AppendFormat("From$='{0}' AND ( ", originName)
+                            borderSQL.AppendFormat("From$='{0}' AND ( ", originName.Replace("'", "''"))
 
                             Dim firstTime As Boolean = True
                             For Each kvp As String In destNotFoundCounter
                                 If Not firstTime Then
                                     borderSQL.Append(" OR ")
                                 End If
-                                borderSQL.AppendFormat("To$='{0}'", kvp)
+                                borderSQL.AppendFormat("To$='{0}'", kvp.Replace("'", "''"))
                                 firstTime = False
                             Next kvp
 

@@ -267,6 +267,14 @@ Public Class MultiPointTests
                 Assert.Contains("Routing from F has failed." & vbCrLf & "No links were found within the snap radius. (The point is 2759m from the network)" &
                                 vbCrLf & "Do you want to continue with routing from the next from point", host.Messages)
                 Assert.Single(File.ReadAllLines(csv))
+
+                ' Names with an apostrophe: the routes beyond the closest N are still removed.
+                host = New PluginHost("roads", Roads, "from", Collection(Point(100, 0, "Name$", "O'Hara")), "to", Collection(Point(1100, 1000, "Name$", "St John's"), Point(1100, 500, "Name$", "D")))
+                Bulk(host, "Shortest Distance using SIS", "10", Sub(f)
+                                                                    Output(f, "", True) : Limits(f, "", "1")
+                                                                    NextPage(f)
+                                                                End Sub)
+                Assert.Equal({"O'Hara-D 1500"}, Lines(host))
             End Sub)
     End Sub
 
