@@ -330,10 +330,14 @@ Public Class frmFindNearest
                                              "TopologyFilter",
                                              gvNoGoLocusName)
         Catch ex As Exception
+            ' The start overlay lies below the output overlay, so removing it moves the output
+            ' overlay down one, and Finally then restores the main form's default overlay.
             If FoundOverlayNo <> -1 Then
                 _sis.RemoveOverlay(CShort(FoundOverlayNo))
+                OutputOverlay -= 1
             End If
             _sis.SetInt(4, 0, "_nDefaultOverlay&", DefaultOverlay)
+            StartingOverlay = DefaultOverlay
             Dim errorMsg As New Text.StringBuilder
             errorMsg.Append(ex.Message)
             errorMsg.Append(vbCrLf)

@@ -9,15 +9,23 @@ Public Class NearestTests
         Link({0, 100000, 1000, 100000}, "_bAuto&", 0))
     Private Shared ReadOnly Targets As String = Collection(Point(10, 195, "Name$", "Across"), Point(600, 5, "Name$", "Along"))
 
+    ''' <summary>Finds from the next position; an error the search throws closes the form and is thrown.</summary>
     Private Shared Sub Find(host As PluginHost, radius As String, createLine As Boolean)
+        Dim failure As Exception = Nothing
         host.OnForm(Of frmFindNearest)(
             Sub(f)
                 PluginHost.Ctl(Of ComboBox)(f, "cbOverlay").SelectedIndex = 1
                 PluginHost.Ctl(Of TextBox)(f, "txtMaxDistance").Text = radius
                 PluginHost.Ctl(Of CheckBox)(f, "chkCreateLine").Checked = createLine
-                PluginHost.Ctl(Of Button)(f, "cmdOK").PerformClick()
+                Try
+                    PluginHost.Ctl(Of Button)(f, "cmdOK").PerformClick()
+                Catch ex As Exception
+                    failure = ex
+                    f.Close()
+                End Try
             End Sub)
         host.Click("Find My Nearest")
+        If failure IsNot Nothing Then Throw failure
     End Sub
 
     <Fact>
@@ -78,6 +86,15 @@ Public Class NearestTests
                 host.Position(10, 100005)
                 Find(host, "0.1", False)
                 Assert.Equal("Not all links are Automatic - see Routing Tools / Settings / General", host.Messages.Last())
+
+                ' An expression the routing refuses: reported, and the overlays are as they were.
+                host.App.Map.Profile.Set("RoutingTools::UserFormula$", "_length# +")
+                host.App.Map.Profile.Set("RoutingTools::MeasurementOption$", "OWN_EXPRESSION")
+                host.Position(10, 5)
+                Find(host, "10", False)
+                Assert.StartsWith("Invalid expression", host.Messages.Last())
+                Assert.Equal({"roads", "targets"}, host.App.Map.Overlays.Select(Function(o) o.Name))
+                Assert.Equal(0, host.App.Map.DefaultOverlay)
 
                 ' the routing service's network: the nearest by route again
                 host.App.Map.Profile.Set("RoutingTools::Osrm::Database$", Path.Combine(host.Folder, "roads.geojson"))
