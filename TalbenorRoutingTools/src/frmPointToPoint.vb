@@ -385,13 +385,14 @@ Public Class frmPointToPoint
         Dim fieldNo As Integer = 5 ' first index is 0. Columns 0-4 are reserved for x, y From and To overlay numbers and match attributes
         For Each att As String In AdditFromPropsQualified
             ' set the equivalent "From" property in the new route to the value of the OverlayNo's att from the saved attribute
+            ' A numeric value missing on the point was stored as NULL, and leaves the property unset.
             Select Case Strings.Right(att, 1)
                 Case "$"
                     _sis.SetStr(0, 0, "From_" & att, CStr(sqlrdr(fieldNo)))
                 Case "&"
-                    _sis.SetInt(0, 0, "From_" & att, CInt(sqlrdr(fieldNo)))
+                    If Not sqlrdr.IsDBNull(fieldNo) Then _sis.SetInt(0, 0, "From_" & att, CInt(sqlrdr(fieldNo)))
                 Case "#"
-                    _sis.SetFlt(0, 0, "From_" & att, sqlrdr.GetDouble(fieldNo))
+                    If Not sqlrdr.IsDBNull(fieldNo) Then _sis.SetFlt(0, 0, "From_" & att, sqlrdr.GetDouble(fieldNo))
             End Select
             fieldNo += 1
 
@@ -402,9 +403,9 @@ Public Class frmPointToPoint
                 Case "$"
                     _sis.SetStr(0, 0, "To_" & att, CStr(sqlrdr(fieldNo)))
                 Case "&"
-                    _sis.SetInt(0, 0, "To_" & att, CInt(sqlrdr(fieldNo)))
+                    If Not sqlrdr.IsDBNull(fieldNo) Then _sis.SetInt(0, 0, "To_" & att, CInt(sqlrdr(fieldNo)))
                 Case "#"
-                    _sis.SetFlt(0, 0, "To_" & att, CDbl(sqlrdr(fieldNo)))
+                    If Not sqlrdr.IsDBNull(fieldNo) Then _sis.SetFlt(0, 0, "To_" & att, CDbl(sqlrdr(fieldNo)))
             End Select
             fieldNo += 1
         Next
@@ -891,6 +892,7 @@ Public Class frmPointToPoint
                         ' straight-line distance tests above have been applied to it.
                         CreateStraightLineRoute(px1, py1, px2, py2, thisMatch)
                         AddAttributesToCurrentItem(reader)      ' add the additional attributes read from the database table
+                        _sis.UpdateItem()
                     End If
                 End If
                 ' RoutesChecked counts only pairs that passed the distance tests, so filtered

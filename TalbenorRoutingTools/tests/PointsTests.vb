@@ -88,26 +88,36 @@ Public Class PointsTests
             Sub()
                 Dim host As New PluginHost("roads", Road,
                                            "homes", Collection(Point(0, 50, "Name$", "H1", "Code$", "A"), Point(1000, 50, "Name$", "H2", "Code$", "B"), Point(2000, 50, "Name$", "H3", "Code$", "C")),
-                                           "sites", Collection(Point(2000, -50, "Name$", "S1", "Code$", "A"), Point(3000, 0, "Name$", "S2", "Code$", "B"), Point(500, 0, "Name$", "S3", "Code$", "Z")))
+                                           "sites", Collection(Point(2000, -50, "Name$", "S1", "Code$", "A", "Visitors&", 120), Point(3000, 0, "Name$", "S2", "Code$", "B"), Point(500, 0, "Name$", "S3", "Code$", "Z")))
                 LastUsedCodes(host)
+                Dim failure As Exception = Nothing
                 host.OnForm(Of frmPointToPoint)(
                     Sub(f)
                         host.OnForm(Of frmLineAttributes)(
                             Sub(a)
                                 PluginHost.Ctl(Of CheckedListBox)(a, "cblFrom").SetItemChecked(1, True)
                                 PluginHost.Ctl(Of CheckedListBox)(a, "cblTo").SetItemChecked(1, True)
+                                PluginHost.Ctl(Of CheckedListBox)(a, "cblTo").SetItemChecked(2, True)
                                 PluginHost.Ctl(Of Button)(a, "cmdOK").PerformClick()
-                                PluginHost.Ctl(Of Button)(f, "cmdOK").PerformClick()
+                                Try
+                                    PluginHost.Ctl(Of Button)(f, "cmdOK").PerformClick()
+                                Catch ex As Exception
+                                    failure = ex
+                                    f.Close()
+                                End Try
                             End Sub)
                         PluginHost.Ctl(Of Button)(f, "cmdLineAttributes").PerformClick()
                     End Sub)
                 host.Click("Match Points")
+                If failure IsNot Nothing Then Throw failure
                 Assert.Equal("2 matches found. OK to proceed with route calculations?", host.Messages.Last())
                 Dim traces = Lines(host, "Network trace")
                 Assert.Equal({"A", "B"}, traces.Select(Function(l) CStr(l.Properties("Match$"))).ToArray())
                 Assert.Equal({2000.0, 2000.0}, traces.Select(Function(l) CDbl(l.Properties("RouteCost#"))).ToArray())
                 Assert.Equal({"H1", "H2"}, traces.Select(Function(l) CStr(l.Properties("From_Name$"))).ToArray())
                 Assert.Equal({"S1", "S2"}, traces.Select(Function(l) CStr(l.Properties("To_Name$"))).ToArray())
+                ' S2 has no Visitors&: its line is made, without one.
+                Assert.Equal({"120", ""}, traces.Select(Function(l) If(l.Properties.ContainsKey("To_Visitors&"), CStr(l.Properties("To_Visitors&")), "")).ToArray())
                 ' The scratch database is gone.
                 Dim appData = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
                 Assert.DoesNotContain(Directory.GetDirectories(appData), Function(d) File.Exists(Path.Combine(d, "MatchPoints.db3")))
