@@ -165,8 +165,14 @@ namespace Talbenor.Tests
         {
             Run(d =>
             {
+                List<string> changed = new List<string>();
+                IComponentChangeService changes = (IComponentChangeService)d.Host.GetService(typeof(IComponentChangeService));
+                changes.ComponentChanged += (s, e) => changed.Add(e.Member.Name);
+                d.Host.TransactionClosed += (s, e) => changed.Add("closed");
                 d.HoverEntry(1);
                 d.Menu("Rename", "Speeds");
+                // Told to the designer, so the name is saved and can be undone.
+                Assert.Equal(new[] { "ListBoxItems", "closed" }, changed);
                 Assert.Equal(new[] { "Rename List Item" }, d.Dialogs);
                 Assert.Equal(new[] { "General", "Speeds" }, d.Entries());
                 Assert.Equal("Speeds", d.Control.Listbox.Items[1].ToString());

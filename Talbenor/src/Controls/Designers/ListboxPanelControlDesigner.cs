@@ -517,10 +517,18 @@ namespace Talbenor.Controls.Designers
 
 			if(newListItem.ShowDialog(mControl) == DialogResult.OK)
 			{
+				// One undo step; the change notification has the new name persisted.
+				DesignerTransaction transaction = m_designHost.CreateTransaction("Rename Listbox Item");
+				PropertyDescriptor itemsProperty = TypeDescriptor.GetProperties(mControl)["ListBoxItems"];
+				m_changeService.OnComponentChanging(mControl, itemsProperty);
+
 				selectedItem.EntryName = newListItem.EntryName;
 				
 				// update the list box item
 				mControl.Listbox.Refresh();
+
+				m_changeService.OnComponentChanged(mControl, itemsProperty, null, null);
+				transaction.Commit();
 			}
 		}
 		#endregion
