@@ -6,11 +6,10 @@ Public Class IsochroneTests
     Private ReadOnly Road As String = Collection(Link({0, 0, 1000, 0}), Link({1000, 0, 2000, 0}), Link({2000, 0, 3000, 0}), Link({3000, 0, 4000, 0}))
     Private ReadOnly Block As String = Collection(Link({0, 0, 1000, 0}), Link({1000, 0, 1000, 1000}), Link({1000, 1000, 0, 1000}), Link({0, 1000, 0, 0}))
 
-    ''' <summary>Selects the points, fills in the form as given and presses OK; an error the run throws closes the form and is thrown.</summary>
+    ''' <summary>Selects the points, fills in the form as given and presses OK.</summary>
     Private Shared Sub Run(host As PluginHost, limits As String, Optional fillResolution As String = Nothing, Optional concentric As Boolean = False,
                            Optional intersect As Boolean = False, Optional output As Integer = 0, Optional buffer As String = Nothing, Optional identifier As String = Nothing)
         host.App.Map.Selection.AddRange(host.Items("points"))
-        Dim failure As Exception = Nothing
         host.OnForm(Of frmIsochrones)(
             Sub(f)
                 If identifier IsNot Nothing Then PluginHost.Ctl(Of ComboBox)(f, "cbAttributeList").SelectedItem = identifier
@@ -24,15 +23,9 @@ Public Class IsochroneTests
                 PluginHost.Ctl(Of CheckBox)(f, "chkConcentric").Checked = concentric
                 PluginHost.Ctl(Of CheckBox)(f, "chkCreateIntersect").Checked = intersect
                 PluginHost.Ctl(Of ComboBox)(f, "ComboBoxOutput").SelectedIndex = output
-                Try
-                    PluginHost.Ctl(Of Button)(f, "cmdOK").PerformClick()
-                Catch ex As Exception
-                    failure = ex
-                    f.Close()
-                End Try
+                host.Press(f, "cmdOK")
             End Sub)
         host.Click("Create Isochrones")
-        If failure IsNot Nothing Then Throw failure
     End Sub
 
     Private Shared Function Area(items As List(Of MapItem), point As Integer, limit As String) As MapItem

@@ -9,23 +9,15 @@ Public Class NearestTests
         Link({0, 100000, 1000, 100000}, "_bAuto&", 0))
     Private Shared ReadOnly Targets As String = Collection(Point(10, 195, "Name$", "Across"), Point(600, 5, "Name$", "Along"))
 
-    ''' <summary>Finds from the next position; an error the search throws closes the form and is thrown.</summary>
     Private Shared Sub Find(host As PluginHost, radius As String, createLine As Boolean)
-        Dim failure As Exception = Nothing
         host.OnForm(Of frmFindNearest)(
             Sub(f)
                 PluginHost.Ctl(Of ComboBox)(f, "cbOverlay").SelectedIndex = 1
                 PluginHost.Ctl(Of TextBox)(f, "txtMaxDistance").Text = radius
                 PluginHost.Ctl(Of CheckBox)(f, "chkCreateLine").Checked = createLine
-                Try
-                    PluginHost.Ctl(Of Button)(f, "cmdOK").PerformClick()
-                Catch ex As Exception
-                    failure = ex
-                    f.Close()
-                End Try
+                host.Press(f, "cmdOK")
             End Sub)
         host.Click("Find My Nearest")
-        If failure IsNot Nothing Then Throw failure
     End Sub
 
     <Fact>

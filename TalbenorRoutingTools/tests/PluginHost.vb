@@ -23,6 +23,7 @@ Public Class PluginHost
     Private ReadOnly _thread As Thread = Thread.CurrentThread
     ' The newest host answers; an older host's timer can still tick on a later test's thread.
     Private Shared _current As PluginHost
+    Private _failure As Exception
 
     Public Sub New(ParamArray maps() As String)
         Folder = Path.Combine(Path.GetTempPath(), "RoutingToolsTests", Guid.NewGuid().ToString("N"))
@@ -84,10 +85,23 @@ Public Class PluginHost
         Return Nothing
     End Function
 
-    ''' <summary>A ribbon click: the button's handler with a new desktop.</summary>
+    ''' <summary>A ribbon click: the button's handler with a new desktop. An error kept by Press is thrown here.</summary>
     Public Sub Click(text As String)
         Dim b = Button(text)
         b.Click.Invoke(b, New SisClickArgs(App.NewDesktop()))
+        Dim failure = _failure
+        _failure = Nothing
+        If failure IsNot Nothing Then Throw failure
+    End Sub
+
+    ''' <summary>Clicks the form's button; an error its handler throws closes the form and is kept for Click.</summary>
+    Public Sub Press(f As Form, name As String)
+        Try
+            Ctl(Of Button)(f, name).PerformClick()
+        Catch ex As Exception
+            _failure = ex
+            f.Close()
+        End Try
     End Sub
 
     Public Shared Function Ctl(Of T As Control)(parent As Control, name As String) As T

@@ -90,7 +90,6 @@ Public Class PointsTests
                                            "homes", Collection(Point(0, 50, "Name$", "H1", "Code$", "A"), Point(1000, 50, "Name$", "H2", "Code$", "B"), Point(2000, 50, "Name$", "H3", "Code$", "C")),
                                            "sites", Collection(Point(2000, -50, "Name$", "S1", "Code$", "A", "Visitors&", 120), Point(3000, 0, "Name$", "S2", "Code$", "B"), Point(500, 0, "Name$", "S3", "Code$", "Z")))
                 LastUsedCodes(host)
-                Dim failure As Exception = Nothing
                 host.OnForm(Of frmPointToPoint)(
                     Sub(f)
                         host.OnForm(Of frmLineAttributes)(
@@ -99,17 +98,11 @@ Public Class PointsTests
                                 PluginHost.Ctl(Of CheckedListBox)(a, "cblTo").SetItemChecked(1, True)
                                 PluginHost.Ctl(Of CheckedListBox)(a, "cblTo").SetItemChecked(2, True)
                                 PluginHost.Ctl(Of Button)(a, "cmdOK").PerformClick()
-                                Try
-                                    PluginHost.Ctl(Of Button)(f, "cmdOK").PerformClick()
-                                Catch ex As Exception
-                                    failure = ex
-                                    f.Close()
-                                End Try
+                                host.Press(f, "cmdOK")
                             End Sub)
                         PluginHost.Ctl(Of Button)(f, "cmdLineAttributes").PerformClick()
                     End Sub)
                 host.Click("Match Points")
-                If failure IsNot Nothing Then Throw failure
                 Assert.Equal("2 matches found. OK to proceed with route calculations?", host.Messages.Last())
                 Dim traces = Lines(host, "Network trace")
                 Assert.Equal({"A", "B"}, traces.Select(Function(l) CStr(l.Properties("Match$"))).ToArray())
